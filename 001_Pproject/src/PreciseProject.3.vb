@@ -356,7 +356,7 @@ Partial Public Class PreciseProject
                 End If
                 If myNode Is Nothing Then
                     MessageBox.Show("No project or file selected", "Not selected", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    Exit Sub
+                    GoTo UpdateStatus
                 End If
                 myTag = CType(myNode.Tag, Resource)
                 Select Case myTag
@@ -372,7 +372,7 @@ Partial Public Class PreciseProject
                         prjItem = MemProjectPath & myNode.Text & "/"
                     Case Else
                         MessageBox.Show("No project or file selected", "Not selected", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        Exit Sub
+                        GoTo UpdateStatus
                 End Select
                 Select Case myTag
                     Case Resource.CFileLocal, Resource.CFileFlash, Resource.CFileMemory

@@ -125,8 +125,8 @@ Partial Public Class PreciseProject
 
     ''' <summary>
     ''' Same copy as copyProject, but into DiskPcPath on the PC, with no output messages and no Try
-    ''' block around the transfer. The overwrite check uses the project list for
-    ''' Resource.PFileLocal.
+    ''' block around the transfer. The overwrite check uses the project folders
+    ''' already in DiskPcPath.
     ''' </summary>
     Overloads Sub copyProject2Disk(ByVal sourceNode As TreeNode, ByVal DiskPcPath As String)
 
@@ -155,7 +155,7 @@ Partial Public Class PreciseProject
         Dim DiskProjectPath As String = DiskPcPath & sourceName & "\"
 
         Dim projectList As String() = Nothing
-        GetProjectList(destinationType, projectList)
+        projectList = GetPcProjectList(DiskPcPath)
 
         If projectList.Length > 0 Then
             For Each project As String In projectList

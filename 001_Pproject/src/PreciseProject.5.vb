@@ -671,6 +671,7 @@ Partial Public Class PreciseProject
             ' the unrounded text. The value must lie within the bar's Minimum and Maximum or
             ' setting Value throws.
             Free = CInt(MemoryStat.objTotalFree)
+            pbGplMemory.Maximum = CInt(MemoryStat.objTotalFree + MemoryStat.objTotalUsed)
             pbGplMemory.Value = Free
             lblMemory.Text = "Free Memory: " & MemoryStat.objTotalFree.ToString & "Mb"
         Else

@@ -112,14 +112,14 @@ Module ProjectModuleMain
         ' replace it with Nothing on error.
         ReDim ProjectFiles(0)
         Select Case Mode
-            Case Resource.PClocal
+            Case Resource.PClocal, Resource.PFileLocal
                 ProjectFiles = GetPcProjectList(PCProjectPath)
-            Case Resource.RemoteFlash
+            Case Resource.RemoteFlash, Resource.PFileFlash
                 dlgStt.SetStatus = "Retrieving Project List." + vbCrLf + "Please Stand By ..."
                 ' DoEvents lets the status text paint before the blocking FTP listing.
                 Application.DoEvents()
                 ProjectFiles = GetFldProjectList(FldProjectPath)
-            Case Resource.RemoteMemory
+            Case Resource.RemoteMemory, Resource.PFileMemory
                 dlgStt.SetStatus = "Retrieving Project List." + vbCrLf + "Please Stand By ..."
                 Application.DoEvents()
                 ProjectFiles = GetFldProjectList(MemProjectPath)
@@ -230,7 +230,7 @@ Module ProjectModuleMain
                 writer = System.IO.File.CreateText(Fpath + FName)
                 If Not FData Is Nothing Then
                     ' Nothing data skips the trim and the added CRLF, so an empty file is written.
-                    FData = FData.TrimEnd(vbCrLf)
+                    FData = FData.TrimEnd(vbCrLf.ToCharArray)
                     FData += vbCrLf
                 End If
                 writer.Write(FData)
@@ -296,17 +296,18 @@ Module ProjectModuleMain
         If Not FData Is Nothing Then
             ' Trailing line breaks are trimmed whatever the source. Modes not listed leave FData
             ' as passed in, apart from this trim.
-            FData = FData.TrimEnd(vbCrLf)
+            FData = FData.TrimEnd(vbCrLf.ToCharArray)
         End If
     End Sub
 
     ' Gets all PC project folders
     Public Function GetPcProjectList(ByVal Path As String) As String()
         Try
-            ' GetDirectories returns full paths, not bare folder names. On error the message is
+            ' GetDirectories returns full paths, not bare folder names; Mono writes them with "/",
+            ' which become "\" for the callers that split on it. On error the message is
             ' shown and Nothing is returned.
             Dim dirList As String() = System.IO.Directory.GetDirectories(Path)
-            Return dirList
+            Return Array.ConvertAll(dirList, Function(d As String) d.Replace("/", "\"))
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Directory Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -747,7 +748,7 @@ RetryOperation:
                 Dim reader As System.IO.StreamReader = System.IO.File.OpenText("gpl.tmp")
                 fileData = reader.ReadToEnd
                 reader.Close()
-                fileData = fileData.TrimEnd(vbCrLf)
+                fileData = fileData.TrimEnd(vbCrLf.ToCharArray)
                 retVal = fileData
                 Return retVal
 
@@ -960,7 +961,7 @@ RetryOperation:
                 ' The data goes through gpl.tmp in the working directory. WriteLine ends the file
                 ' with one line break after the trim.
                 newGPLfile = System.IO.File.CreateText("gpl.tmp")
-                FileData = FileData.TrimEnd(vbCrLf)
+                FileData = FileData.TrimEnd(vbCrLf.ToCharArray)
                 newGPLfile.WriteLine(FileData)
                 newGPLfile.Close()
 

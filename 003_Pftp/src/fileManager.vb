@@ -7,8 +7,7 @@ Public Class fileManager
     ''' </summary>
     Public Event PlFileEditRequest(ByVal fPath As String, ByVal fData As String, ByVal ftype As Integer, ByVal isReadOnly As Boolean, ByVal ProjectList() As String)
     ''' <summary>
-    ''' ExecuteAppAction raises this once PlRemoveFile returns; PlRemoveFile does not report whether
-    ''' the delete took place.
+    ''' ExecuteAppAction raises this once PlRemoveFile reports that the delete took place.
     ''' </summary>
     Public Event PlFileRemoved(ByVal fPath)
 
@@ -131,7 +130,7 @@ RETRY:
     '        from the user specified GPL Controller
     'Params: filePath = the full path and filename of the file to remove
     '          in linux format - /path/to/project.dir/projectfile.ext
-    Public Sub PlRemoveFile(ByVal FilePath As String)
+    Public Function PlRemoveFile(ByVal FilePath As String) As Boolean
 RETRY:
         Try
             ftp.Login(LastUserName, LastPassword)
@@ -147,11 +146,13 @@ RETRY:
             r = MessageBox.Show(Msg, "Are you sure?", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
             If r = DialogResult.Yes Then
                 ftp.Delete(rPath)
+                Return True
             End If
         Catch ex As EnterpriseDT.Net.Ftp.FTPException
             ' A reply code of 257 is taken as a completed delete and shows no message.
             If ex.ReplyCode = 257 Then
                 'we have successfully deleted the file
+                Return True
             Else
                 Dim eRetry As Boolean = False
                 Me.CheckForTimeout(Err(), eRetry)
@@ -162,7 +163,7 @@ RETRY:
                 End If
             End If
         End Try
-    End Sub
+    End Function
 #End Region
 
 #Region "Public Properties"
@@ -494,7 +495,7 @@ RETRY:
             Case AppAction.FilePreview
                 gplPreviewFile(tvFTP.SelectedNode)
             Case AppAction.FileRemove
-                Call PlRemoveFile(tvFTP.SelectedNode.FullPath)
+                If Not PlRemoveFile(tvFTP.SelectedNode.FullPath) Then Exit Select
                 RaiseEvent PlFileRemoved(tvFTP.SelectedNode.FullPath)
                 Dim ndx As System.Windows.Forms.TreeNode
                 ndx = tvFTP.SelectedNode

@@ -16,9 +16,8 @@ Public Class ConfigDef
         ReDim AxisMask(numberOfRobots - 1)
         ReDim robotName(numberOfRobots - 1)
         numRob = numberOfRobots
-        ' Only indices 0-3 are set to an empty string; row and column 4 stay Nothing.
-        For i = 0 To 3
-            For j = 0 To 3
+        For i = 0 To 4
+            For j = 0 To 4
                 motorImportPath(i, j) = ""
             Next j
         Next i

@@ -51,7 +51,7 @@ Public Class MotorDef
    System.ComponentModel.DefaultValueAttribute(0)> _
    Public ReadOnly Property MotorName() As String
         Get
-            Return MotorPAC.Item(2012)
+            Return MotorPAC.pdbNumS(2012)
         End Get
     End Property
     <System.ComponentModel.CategoryAttribute("2. Configuration"), _
@@ -59,7 +59,7 @@ Public Class MotorDef
     System.ComponentModel.DefaultValueAttribute(0)> _
     Public ReadOnly Property MotorCommutationMethod() As String
         Get
-            Return MotorPAC.Item(10030)
+            Return MotorPAC.pdbNumS(10030)
         End Get
     End Property
     Public MotorNumber As Integer = 0
@@ -117,7 +117,7 @@ Public Class MotorDef
                     'must be string so ..
                     id = v1.DataID
                     Dim s As String
-                    s = MotorPAC.GetPdbNumS(id, 0, ik)
+                    s = MotorPAC.GetPdbNumS(id, 0, ik).Trim
                     RobDef.RobotPAC.SetPdbNumS(id, motorIdx - 1, s)
 
                 Case -1000, -1001, 10026, 10028, 10031

@@ -159,7 +159,7 @@ Public Class PrecisePacManager
     End Sub
     Public Sub GPLSaveFiles(ByVal Mode As ResourceDest, ByVal sPath As String, ByVal sFile As String, ByVal fData As String)
         ' Remote writes need an active GPLcomm link; local writes go ahead without it.
-        If Mode = ResourceDest.RemoteConfig And Not (GPLcomm.IsActive) Then
+        If Mode = ResourceDest.RemoteConfig AndAlso Not (GPLcomm.IsActive) Then
             MessageBox.Show("GDE is not able to save this file because it is not connected to the controller.", "Connection not available", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -220,7 +220,7 @@ Public Class PrecisePacManager
             ' as controller.pac.
             If FileData.Length > 0 Then
                 Dim Result As Boolean = aCont.controllerPAC.DecodeData(FileData)
-                If Result = False Then Exit Function
+                If Result = False Then dlg.Close() : Exit Function
                 aCont.ControllerName = config.ControllerName
                 ' One entry per robot, at index kMod, taken from config.kMod.
                 For kMod = 0 To config.numRob - 1
@@ -240,7 +240,7 @@ Public Class PrecisePacManager
                 ProjectModuleMain.GetFile(Resource.PClocal, sPath & "robot01.pac", FileData)
                 If FileData.Length > 0 Then
                     Dim Result As Boolean = aModel.RobotPAC.DecodeData(FileData)
-                    If Result = False Then Exit Function
+                    If Result = False Then dlg.Close() : Exit Function
                     aModel.RobotName = config.robotName(kMod)
                     aModel.RobotPAC.SetPdbNum(2000, 0, config.nAxes(kMod))
                     aModel.RobotPAC.SetPdbNum(2003, 0, config.AxisMask(kMod))
@@ -930,6 +930,70 @@ Public Class PrecisePacManager
             isCopyActive = False
         End Try
     End Sub
+    Private Sub ExecuteAppAction(ByVal Action As AppAction)
+        Dim selNode As TreeNode = Me.tvPcConfig.SelectedNode
+        If selNode Is Nothing Then selNode = Me.tvFlashConfig.SelectedNode
+        Dim selTag As ProjectModuleMain.TvTagID
+        If Not (selNode Is Nothing) Then selTag = CType(selNode.Tag, ProjectModuleMain.TvTagID)
+        Select Case Action
+            Case AppAction.FileRefresh, AppAction.FileSetProjectPathHistory
+                InitTreeview()
+            Case AppAction.FileRemove
+                GplRemoveConfiguration()
+            Case AppAction.FileSaveConfiguration, AppAction.MemorySaveFlash
+                GPLSaveConfiguration(selNode)
+                UpdateAllFromRootOf(selNode)
+            Case AppAction.FileUpdatePadDef
+                GPLUpdateDefinitions()
+            Case AppAction.FileCopyConfiguration, AppAction.MemorySavePC
+                If selTag Is Nothing Then Exit Sub
+                If selTag.ResourceType = Resource.PClocal Then copyConfigFromPC(selTag) Else copyConfigFromFlash(selTag)
+            Case AppAction.FileSetProjectPath
+                FolderBrowserDialog1.SelectedPath = PCProjectPath
+                If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
+                    PCProjectPath = FolderBrowserDialog1.SelectedPath
+                    UpdateHistoryIndex(PCProjectPath)
+                    InitTreeview()
+                End If
+            Case AppAction.FileNewConfiguration
+                ' The new set takes its name, robots and axes from the selected configuration.
+                If selTag Is Nothing Then Exit Sub
+                Dim config As New ConfigDef(selTag.Controller.RobotPacArray.Count)
+                config.ControllerName = selTag.Controller.ControllerName
+                For Each RobDef As RobotDef In selTag.Controller.RobotPacArray
+                    Dim k As Integer = RobDef.RobotNum - 1, stt As Integer
+                    config.kMod(k) = CInt(selTag.Controller.controllerPAC.GetPdbNum(116, k, stt))
+                    config.nAxes(k) = RobDef.MotorPacArray.Count
+                    config.AxisMask(k) = CInt(RobDef.RobotPAC.GetPdbNum(2003, 0, stt))
+                    config.robotName(k) = RobDef.RobotName
+                Next
+                GPLBuildConfiguration(config)
+            Case AppAction.FileImportMotor, AppAction.FileExportMotor
+                If selTag Is Nothing OrElse selTag.NodeType <> NodeType.Motor Then Exit Sub
+                Dim aMotor As MotorDef
+                For Each MotDef As MotorDef In CType(selTag.Controller.RobotPacArray.Item(selTag.RobNum - 1), RobotDef).MotorPacArray
+                    If MotDef.MotorNumber = selTag.MotorNum Then aMotor = MotDef
+                Next
+                If Action = AppAction.FileImportMotor Then
+                    OpenFileDialog1.InitialDirectory = PcAppDir & "\Library\MotorDefinitions"
+                    OpenFileDialog1.Filter = "Motor Definitions (*.mdef)|*.mdef"
+                    If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+                    aMotor.LoadMotorDef(OpenFileDialog1.FileName, ResourceDest.PClocal)
+                    aMotor.IsModified = True
+                    UpdateTreenode(selNode)
+                    RaiseEvent PlObjectSelected(aMotor)
+                Else
+                    Dim dlg As New dlgInputDesc
+                    dlg.GplMotorInformation = aMotor.MotorPAC.pdbNumS(-1000)
+                    If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+                    aMotor.MotorPAC.pdbNumS(-1000) = dlg.GplMotorInformation
+                    SaveFileDialog1.InitialDirectory = PcAppDir & "\Library\MotorDefinitions"
+                    SaveFileDialog1.Filter = "Motor Definitions (*.mdef)|*.mdef"
+                    SaveFileDialog1.FileName = aMotor.MotorName & ".mdef"
+                    If SaveFileDialog1.ShowDialog() = DialogResult.OK Then aMotor.StoreMotorDef(SaveFileDialog1.FileName, ResourceDest.PClocal)
+                End If
+        End Select
+    End Sub
     Private Sub UpdateAllFromRootOf(ByVal tNode As TreeNode)
         ' Walks up to the controller node, then refreshes the icons of it, its robots and their
         ' motors.
@@ -1288,7 +1352,7 @@ Public Class PrecisePacManager
                 copyConfigFromFlash(tvTag)
                 e.Effect = DragDropEffects.None
             End If
-            Me.BuildTreeView(tn, CType(tn.Tag, Resource))
+            Me.BuildTreeView(tn, CType(tn.Tag, ProjectModuleMain.TvTagID).ResourceType)
             setConditionals(Me.tvPcConfig.SelectedNode, True)
         End If
 
@@ -1324,7 +1388,7 @@ Public Class PrecisePacManager
             If Not (tn Is Nothing) Then
                 Me.BuildTreeView(tn, CType(tn.Tag, Resource))
             Else
-                BuildTreeView(New TreeNode, Resource.RemoteConfig)
+                InitTreeview()
                 RaiseEvent PlSelectProjectRequest(fileName)
             End If
             setConditionals(Me.tvPcConfig.SelectedNode, True)

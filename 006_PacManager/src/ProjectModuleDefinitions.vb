@@ -406,7 +406,7 @@ Public Class PacFileObject
     ''' Returns the raw element at ArrIdx of the comma split, untrimmed: for "1, 2" index 1 gives "
     ''' 2". Returns "" when the ID is missing or the index is past the end or negative.
     ''' </summary>
-    Public Function GetPdbNumS(ByVal DataID As Integer, ByVal ArrIdx As Integer, ByVal Stt As Integer) As String
+    Public Function GetPdbNumS(ByVal DataID As Integer, ByVal ArrIdx As Integer, ByRef Stt As Integer) As String
         Dim DataI As DataID
         Dim DataA() As String
         Dim RetVal As String = ""
@@ -477,7 +477,7 @@ Public Class PacFileObject
     ''' CSng accepts the space-padded elements DecodeData writes. A quoted or non-numeric element
     ''' returns 0, the same as a stored 0.
     ''' </summary>
-    Public Function GetPdbNum(ByVal DataID As Integer, ByVal ArrIdx As Integer, ByVal Stt As Integer) As Single
+    Public Function GetPdbNum(ByVal DataID As Integer, ByVal ArrIdx As Integer, ByRef Stt As Integer) As Single
         Dim DataI As DataID
         Dim DataA() As String
         Dim RetVal As Single = 0.0
@@ -633,10 +633,13 @@ Public Class ControllerDef
     <System.ComponentModel.CategoryAttribute("1. Identity"), _
     System.ComponentModel.DescriptionAttribute("Controller Name"), _
     System.ComponentModel.DefaultValueAttribute(CInt(0))> _
-    ReadOnly Property ControllerName() As String
+    Property ControllerName() As String
         Get
             Return Me.controllerPAC.pdbNumS(109) 'Network System Name
         End Get
+        Set(ByVal Value As String)
+            Me.controllerPAC.pdbNumS(109) = Value
+        End Set
     End Property
     ''' <summary>
     ''' Counts the non-zero entries of ID 116, so "1, 0, 3" gives 2. Any entry that is not an
@@ -697,10 +700,13 @@ Public Class RobotDef
     <System.ComponentModel.CategoryAttribute("1. Identity"), _
     System.ComponentModel.DescriptionAttribute("Robot Name"), _
     System.ComponentModel.DefaultValueAttribute(CInt(0))> _
-    ReadOnly Property RobotName() As String
+    Property RobotName() As String
         Get
             Return Me.RobotPAC.pdbNumS(2002)
         End Get
+        Set(ByVal Value As String)
+            Me.RobotPAC.pdbNumS(2002) = Value
+        End Set
     End Property
 
     <System.ComponentModel.DescriptionAttribute("Robot Number Of Axes"), _

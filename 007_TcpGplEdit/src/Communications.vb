@@ -135,8 +135,8 @@ Public Class Communications
         'Disconnects from the GPL controller.
 
         Try
-            Client.Close()
             Client.GplClearConnection()
+            Client.Close()
             Client = Nothing
             GplEvents.StopClientThread()
             GplEvents.DisConnect()
@@ -892,7 +892,7 @@ Public Class Communications
         ' short reply, is read as a list of name and state pairs.
         If ThreadName.Length > 0 And strArr.Length >= 8 Then
             retThread.objThreadName = strArr(CType(TMess.ThreadName, Integer))
-            ' A state word other than the four below leaves objThreadState at its default, Idle.
+            ' A state word that names no state leaves objThreadState at its default, Idle.
             lcStt = strArr(CType(TMess.ThreadState, Integer)).ToLower
             If lcStt = "idle" Then
                 retThread.objThreadState = ThreadStatusObj.ThreadState.Idle
@@ -902,6 +902,11 @@ Public Class Communications
                 retThread.objThreadState = ThreadStatusObj.ThreadState.Paused
             ElseIf lcStt = "error" Then
                 retThread.objThreadState = ThreadStatusObj.ThreadState.ThreadError
+            Else
+                ' Any other state word is matched to the state of that name, so "stopped" gives Stopped.
+                For Each stName As String In [Enum].GetNames(GetType(ThreadStatusObj.ThreadState))
+                    If stName.ToLower = lcStt Then retThread.objThreadState = CType([Enum].Parse(GetType(ThreadStatusObj.ThreadState), stName), ThreadStatusObj.ThreadState)
+                Next
             End If
             retThread.objThreadStatus = CInt(strArr(CType(TMess.StatusCode, Integer)))
             ' The status string arrives quoted, and the quotes are trimmed.
@@ -931,6 +936,10 @@ Public Class Communications
                         retThread.objThreadStt(currAddress) = ThreadStatusObj.ThreadState.Paused
                     ElseIf lcStt = "error" Then
                         retThread.objThreadStt(currAddress) = ThreadStatusObj.ThreadState.ThreadError
+                    Else
+                        For Each stName As String In [Enum].GetNames(GetType(ThreadStatusObj.ThreadState))
+                            If stName.ToLower = lcStt Then retThread.objThreadStt(currAddress) = CType([Enum].Parse(GetType(ThreadStatusObj.ThreadState), stName), ThreadStatusObj.ThreadState)
+                        Next
                     End If
                     currAddress += 1
                 End If
@@ -1536,7 +1545,8 @@ Public Class Communications
             ' controller sends ahead of a reply is never returned or logged.
             Do
                 ' ReadLine strips the line ending, so CRLF is put back to keep the line breaks
-                ' that callers later split on.
+                ' that callers later split on. A closed connection ends the read as a failure.
+                If RdStrm.EndOfStream Then Throw New IOException("Connection closed by the controller")
                 rdString = RdStrm.ReadLine & CRLF
                 IdxStart = InStr(rdString.ToLower, "<data>")
             Loop Until (IdxStart <> 0)
@@ -1546,6 +1556,7 @@ Public Class Communications
             ' Lines are appended until "</status>" appears anywhere in the accumulated text. The
             ' reply is returned only as a whole DATA/STATUS block.
             Do
+                If RdStrm.EndOfStream Then Throw New IOException("Connection closed by the controller")
                 rdString &= RdStrm.ReadLine & CRLF
             Loop Until InStr(rdString.ToLower, "</status>") <> 0
             retVal.objRawMessage = rdString
@@ -1723,6 +1734,16 @@ Public Class Communications
             Running = 1
             Paused = 2
             ThreadError = 3
+            Dead = 4
+            KeyDelay = 5
+            Stopped = 6
+            debugPaused = 7
+            errorPaused = 8
+            undefined = 9
+            tsstClear = 10
+            tsstError = 11
+            NotRunning = 12
+            ThreadComplete = 13
         End Enum
 
     End Class

@@ -418,7 +418,7 @@ Public Class Main
                     GrSampleEnd = GrSampleEnd + IntChange
                     If GrSampleEnd >= DLNumSamples Then
                         'Adjust the result end point to keep the displayed range the same
-                        GrSampleStart = GrSampleStart - GrSampleEnd + DLNumSamples + 1
+                        GrSampleStart = GrSampleStart - GrSampleEnd + DLNumSamples - 1
                         GrSampleEnd = DLNumSamples - 1
                     End If
                     ComputeGraph()
@@ -495,15 +495,14 @@ Public Class Main
     Private Sub Graph_ZoomIn(ByVal sender As Object, ByVal e As AxOscilloChartProject.__OscilloChartPro_ZoomInEvent) Handles Graph.ZoomIn
         'Called in response to selecting an area of the graph and left clicking. Similar to Rescale.
 
-        Dim ymin As Integer              'deg C per spoke minimum
-        Dim ymax As Integer              'deg C per spoke maximum
+        Dim ymin As Double              'deg C per spoke minimum
+        Dim ymax As Double              'deg C per spoke maximum
 
         'Get the zoomed out max/min
-        ymin = CInt(e.ymin)
+        ymin = e.ymin
         ' GrSampleEnd is set before GrSampleStart because e.point1 and e.point2 are offsets from
-        ' the old start. Swapping the two lines would shift the end by point1. CInt rounds the new
-        ' y limits to whole numbers.
-        ymax = CInt(e.ymax)
+        ' the old start. Swapping the two lines would shift the end by point1.
+        ymax = e.ymax
         'Set the next GrSampleEnd
         GrSampleEnd = (GrSampleStart + e.point2)
         'Set the next starting sample 

@@ -19,3 +19,9 @@ Public Class GuidanceInstall
     Public Commands As New ArrayList
     Public isValid As Boolean = False
 End Class
+
+Public Enum ProcessType
+    Copy
+    Folder
+    Remove
+End Enum

@@ -872,7 +872,7 @@ Module ProjectModuleMain
                     End If
                 End If
 
-                C = 0
+                Throw
             Catch ex2 As Exception
                 Dim eRetry As Boolean = False
                 CheckForTimeout(Err(), eRetry)
@@ -886,6 +886,7 @@ Module ProjectModuleMain
                     System.Threading.Thread.Sleep(1000)
                     Continue While
                 End If
+                Throw
             End Try
             Exit While
         End While
@@ -924,7 +925,7 @@ Module ProjectModuleMain
                     End If
                 End If
 
-                C = 0
+                Throw
             Catch ex2 As Exception
                 Dim eRetry As Boolean = False
                 CheckForTimeout(Err(), eRetry)
@@ -938,6 +939,7 @@ Module ProjectModuleMain
                     System.Threading.Thread.Sleep(1000)
                     Continue While
                 End If
+                Throw
             End Try
             Exit While
         End While

@@ -11,8 +11,8 @@ Public Class AssemblyInfo
     Private myType As Type
 
     Public Sub New()
-        ' Get type info. for entry-point class
-        myType = GetType(pEdit)
+        ' Get type info. for the program this class is built into
+        myType = GetType(AssemblyInfo)
     End Sub
 
     ' Assembly's "attributes"

@@ -136,7 +136,6 @@ Partial Public Class pEdit
     Dim languagePath As String = ""
     Dim findReplaceOptions As New SE.FindReplaceOptions
 
-    Dim gComm As PFTP.FTPCommonComponents = Globals.GPLCOMM
     Public lblHeartbeat As New System.Windows.Forms.Label
     Dim lastURL As String = ""
     Dim lastURLTime As Double = 0

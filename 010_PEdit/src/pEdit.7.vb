@@ -22,7 +22,7 @@ Partial Public Class pEdit
     Private WithEvents editor As SyntaxEditor
     Private WithEvents extEditor As GEdit
     Private WithEvents objectEditor As GplMotionObjectEdit
-    Private WithEvents gComm As TcpGplEdit.Communications
+    Private WithEvents gComm As TcpGplEdit.Communications = Globals.GPLCOMM
 #End Region
 
 #Region " Menu Events "

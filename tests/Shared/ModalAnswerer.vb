@@ -1,0 +1,41 @@
+Imports System.Reflection
+
+''' <summary>
+''' Answers the modal dialogs that the code under test opens (MessageBox and ShowDialog forms), so a
+''' test can drive a handler that asks the user something. Each dialog seen is recorded as
+''' "caption: text"; MessageBoxes are closed with the answer given, other modal forms are handed to
+''' OnDialog (which may fill them in and must close them) or closed with Cancel.
+''' </summary>
+Public Class ModalAnswerer
+    Implements IDisposable
+
+    Public ReadOnly Seen As New List(Of String)
+    Public Answer As DialogResult
+    Public OnDialog As Action(Of Form)
+    Private WithEvents Tick As New Timer With {.Interval = 50}
+
+    Public Sub New(Optional ByVal answer As DialogResult = DialogResult.OK)
+        Me.Answer = answer
+        Tick.Start()
+    End Sub
+
+    Private Sub Tick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tick.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Modal OrElse f.Tag Is Me Then Continue For
+            f.Tag = Me
+            If f.GetType().Name = "MessageBoxForm" Then
+                Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Seen.Add(f.Text & ": " & CStr(text?.GetValue(f)))
+                f.DialogResult = Answer
+            Else
+                Seen.Add(f.Text)
+                If OnDialog IsNot Nothing Then OnDialog(f) Else f.DialogResult = DialogResult.Cancel
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tick.Stop()
+        Tick.Dispose()
+    End Sub
+End Class
