@@ -27,7 +27,7 @@ Module Globals
     Public GPLkeywords As New ArrayList
 
     'declarations for timer loop
-    Public GPLheartbeatTime As Double = Timer
+    Public GPLheartbeatTime As Double = DateAndTime.Timer
     Public GPLtoggle As Integer = 0
     Public GPLDebugRefresh As Boolean = False
 

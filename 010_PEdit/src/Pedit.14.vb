@@ -314,7 +314,7 @@ Partial Public Class pEdit
 
             Case ControlType.Transform
                 Dim mName As String = GetModuleName(GPLTrackCurrent.FileName)
-                eText = objectEditor.ObjDefinition(mName)
+                eText = objectEditor.GplText(mName)
 
             Case ControlType.Debugger
                 eText = ""

@@ -40,7 +40,7 @@ Module Startup
                 Dim part2Pieces() As String = pieces(1).Split("=")
                 ' The first mscorlib entry decides: a match continues, otherwise the warning shows
                 ' and the editor never opens.
-                If InStr(part2Pieces(1), "1.0.50") Then
+                If InStr(part2Pieces(1), "4.0.0") Then
                     Exit For
                 Else
                     Dim s1 As String = ""

@@ -415,7 +415,7 @@ Partial Public Class pEdit
                 ' The object editor is keyed by the file name up to the first dot. For example,
                 ' "a.b.c" looks up item "a".
                 parts = gplline.Split(".")
-                File = objectEditor.Item(parts(0))
+                File = objectEditor.GplText(parts(0))
         End Select
         ' File stays empty if ControlType is neither Editor nor Transform, and that empty text is
         ' what gets written below.
@@ -669,7 +669,7 @@ UpdateControls:
                                 If saveType = "t" Then
                                     objectEditor = CType(doc.Child, GplMotionObjectEdit)
                                     parts = gpltrack.FileName.Split(".")
-                                    saveAs = objectEditor.Item(parts(0))
+                                    saveAs = objectEditor.GplText(parts(0))
                                 ElseIf saveType = EPrefix Then
                                     codeEdit = CType(doc.Child, GEdit)
                                     saveAs = codeEdit.SyntaxEditor1.Document.Text

@@ -846,6 +846,39 @@ selected_one_by_choice_or_default:
 
     End Sub
 
+    Private Sub plFileEditEvent(ByVal fPath As String, ByVal fData As String, ByVal fType As Integer, ByVal isReadOnly As Boolean, ByVal ProjectList() As String)
+
+        ' Open the file's text in an editor, cache its public objects and show its breakpoints
+
+        Dim fName As String = GetFileNameFromPath(fPath)
+        Dim isOpen As Boolean
+        Dim Cache As New Globals.CacheObjectList
+
+        If fName.ToLower.EndsWith(".gpo") Then
+            gplNewObjectEditor(fName, fPath, fType, isOpen)
+            If isOpen Then Exit Sub
+            objectEditor.GplText(GetModuleName(fName)) = fData
+        Else
+            gplNewEditor(fName, fPath, fType, isOpen)
+            If isOpen Then Exit Sub
+            editor.Document.Text = fData
+            editor.Document.ReadOnly = isReadOnly
+        End If
+        fileInfoPanel.Text = fPath
+        GPLTrackCurrent.IsModified = False
+
+        Cache.FileName = GPLTrackCurrent.FileName
+        Cache.ControlType = GPLTrackCurrent.ControlType
+        Cache.OriginIs = GPLTrackCurrent.OriginIs
+        Cache.Path = GPLTrackCurrent.Path
+        Cache.TagName = GPLTrackCurrent.TagName
+        Cache.GPLObject = CacheReturnPublicObjects(fData)
+        CacheAddFile(Cache, GPLTrackCurrent, ProjectList)
+        BreakPointsUpdate(fName, fPath, fType)
+        UpdateStatusBar()
+
+    End Sub
+
     Private Sub GplObjectChangedEvent()
 
         ' Mark the current document as modified
@@ -869,7 +902,7 @@ selected_one_by_choice_or_default:
     Private Sub TimerSplash_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerSplash.Tick
         ' The timer is disabled first so this tick runs only once.
         TimerSplash.Enabled = False ' Timer aughhh!
-        SplashScreen.SplashScreen.CloseForm() ' Splash, splash, splash!!
+        Global.SplashScreen.SplashScreen.CloseForm() ' Splash, splash, splash!!
         Dim myKey As License.vb.Key = New License.vb.Key
         Dim ActivationState As Boolean
         ' When this returns True, the activation page is shown and SetActivationState runs

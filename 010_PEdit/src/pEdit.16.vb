@@ -147,6 +147,10 @@ Partial Public Class pEdit
 
         End Sub
     End Class
+    ' Display priority of the breakpoint glyph; the debug arrow (priority 10) draws over it.
+    Enum BreakPointIndicators
+        BreakPoint = 5
+    End Enum
     Class GPLBreakPointIndicator
         Inherits LineIndicator
         Public Sub New(ByVal name As String, ByVal priority As Integer)

@@ -34,13 +34,6 @@ Namespace SplashScreen
             End Get
         End Property
 
-        ' The same form under the name the callers reach it by through a variable of this type.
-        Public Shared ReadOnly Property SplashScreen() As SplashScreen
-            Get
-                Return m_SplashForm
-            End Get
-        End Property
-
         Public Shared Sub ShowSplashScreen()
             If Not m_SplashForm Is Nothing Then Return
             m_SplashForm = New SplashScreen

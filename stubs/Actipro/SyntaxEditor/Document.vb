@@ -117,7 +117,7 @@ Namespace ActiproSoftware.SyntaxEditor
             Return Math.Min(Lines(line).StartOffset + Math.Max(0, position.Character), Lines(line).EndOffset)
         End Function
 
-        Public Function OffsetToPosition(ByVal offset As Integer) As Position
+        Friend Function OffsetToPosition(ByVal offset As Integer) As Position
             Dim line As Integer = Lines.IndexOf(offset)
             Return New Position(line, offset - Lines(line).StartOffset)
         End Function
@@ -194,7 +194,7 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Public Sub SaveFileAsHtml(ByVal path As String, ByVal exportType As HtmlExportType, ByVal lineEnd As LineEndStyle)
             Dim html As New StringBuilder("<html><head><title>Document</title></head><body><pre style=""font-family: Courier New"">")
-            For Each t As Token In Coloured(Tokens)
+            For Each t As Token In AllTokens(Tokens)
                 Dim c As Color = m_Language.ColorOf(t.Key)
                 If c.IsEmpty Then
                     html.Append(WebUtility.HtmlEncode(t.Text))
@@ -210,7 +210,7 @@ Namespace ActiproSoftware.SyntaxEditor
             File.WriteAllText(path, ToRtf(font, 0, m_Text.Length, LineEnds(CInt(lineEnd))))
         End Sub
 
-        Private Shared Function Coloured(ByVal tokens As TokenCollection) As IEnumerable(Of Token)
+        Private Shared Function AllTokens(ByVal tokens As TokenCollection) As IEnumerable(Of Token)
             Return Enumerable.Range(0, tokens.Count).Select(Function(i) tokens(i))
         End Function
 
@@ -224,7 +224,7 @@ Namespace ActiproSoftware.SyntaxEditor
             rtf.AppendFormat("}}\f0\fs{0} ", CInt(font.SizeInPoints * 2))
             ' Spaces and line ends keep the colour of the run they are in, so runs stay long.
             Dim current As Integer = 0
-            For Each t As Token In Coloured(Tokens)
+            For Each t As Token In AllTokens(Tokens)
                 If t.EndOffset <= startOffset OrElse t.StartOffset >= endOffset Then Continue For
                 Dim text As String = t.Text.Substring(Math.Max(0, startOffset - t.StartOffset))
                 text = text.Substring(0, Math.Min(text.Length, endOffset - Math.Max(t.StartOffset, startOffset)))
@@ -252,34 +252,34 @@ Namespace ActiproSoftware.SyntaxEditor
 
     Public Class DocumentLine
         Private ReadOnly document As Document
-        Public ReadOnly Property Index As Integer
+        Friend ReadOnly Index As Integer
 
         Friend Sub New(ByVal document As Document, ByVal index As Integer)
             Me.document = document
             Me.Index = index
         End Sub
 
-        Public ReadOnly Property StartOffset As Integer
+        Friend ReadOnly Property StartOffset As Integer
             Get
                 Return document.LineStarts(Index)
             End Get
         End Property
 
         ''' <summary>Offset of the line end, before its terminator.</summary>
-        Public ReadOnly Property EndOffset As Integer
+        Friend ReadOnly Property EndOffset As Integer
             Get
                 If Index + 1 < document.LineStarts.Count Then Return document.LineStarts(Index + 1) - 1
                 Return document.Text.Length
             End Get
         End Property
 
-        Public ReadOnly Property Length As Integer
+        Friend ReadOnly Property Length As Integer
             Get
                 Return EndOffset - StartOffset
             End Get
         End Property
 
-        Public ReadOnly Property Text As String
+        Friend ReadOnly Property Text As String
             Get
                 Return document.Text.Substring(StartOffset, Length)
             End Get
@@ -322,7 +322,7 @@ Namespace ActiproSoftware.SyntaxEditor
 
     Public Class Indicator
         Public ReadOnly Property Name As String
-        Public ReadOnly Property Priority As Integer
+        Friend ReadOnly Priority As Integer
 
         Public Sub New(ByVal name As String, ByVal priority As Integer)
             Me.Name = name
@@ -390,7 +390,7 @@ Namespace ActiproSoftware.SyntaxEditor
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Indicator
+        Default Friend ReadOnly Property Item(ByVal index As Integer) As Indicator
             Get
                 Return Selected()(index)
             End Get

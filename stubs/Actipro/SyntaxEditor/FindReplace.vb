@@ -8,11 +8,11 @@ Imports System.Windows.Forms
 Namespace ActiproSoftware.SyntaxEditor
 
     Public Class FindReplaceOptions
-        Public Property FindText As String = ""
-        Public Property ReplaceText As String = ""
-        Public Property MatchCase As Boolean
-        Public Property MatchWholeWord As Boolean
-        Public Property SearchUp As Boolean
+        Friend FindText As String = ""
+        Friend ReplaceText As String = ""
+        Friend MatchCase As Boolean
+        Friend MatchWholeWord As Boolean
+        Friend SearchUp As Boolean
     End Class
 
     Public Class FindReplaceResultSet
@@ -41,7 +41,7 @@ Namespace ActiproSoftware.SyntaxEditor
         End Function
 
         ''' <summary>Selects the next match after the selection (before it when searching up), wrapping around.</summary>
-        Public Function Find(ByVal options As FindReplaceOptions) As FindReplaceResultSet
+        Friend Function Find(ByVal options As FindReplaceOptions) As FindReplaceResultSet
             If options.FindText.Length = 0 Then Return New FindReplaceResultSet(0)
             Dim text As String = editor.Document.Text
             Dim sel As Selection = editor.SelectedView.Selection
@@ -54,7 +54,7 @@ Namespace ActiproSoftware.SyntaxEditor
         End Function
 
         ''' <summary>Replaces the selection when it is a match, then finds the next one.</summary>
-        Public Function Replace(ByVal options As FindReplaceOptions) As FindReplaceResultSet
+        Friend Function Replace(ByVal options As FindReplaceOptions) As FindReplaceResultSet
             Dim sel As Selection = editor.SelectedView.Selection
             Dim m As Match = Pattern(options).Match(editor.SelectedView.SelectedText)
             If sel.Length > 0 AndAlso m.Success AndAlso m.Length = sel.Length Then
@@ -63,7 +63,7 @@ Namespace ActiproSoftware.SyntaxEditor
             Return Find(options)
         End Function
 
-        Public Function ReplaceAll(ByVal options As FindReplaceOptions) As FindReplaceResultSet
+        Friend Function ReplaceAll(ByVal options As FindReplaceOptions) As FindReplaceResultSet
             If options.FindText.Length = 0 Then Return New FindReplaceResultSet(0)
             Dim text As String = editor.Document.Text
             Dim matches As MatchCollection = Pattern(options).Matches(text)

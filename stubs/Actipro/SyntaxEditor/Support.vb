@@ -53,7 +53,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Public Line As Integer
         Public Character As Integer
 
-        Public Sub New(ByVal line As Integer, ByVal character As Integer)
+        Friend Sub New(ByVal line As Integer, ByVal character As Integer)
             Me.Line = line
             Me.Character = character
         End Sub
@@ -62,7 +62,7 @@ Namespace ActiproSoftware.SyntaxEditor
     Public Class InvalidLanguageDefinitionException
         Inherits Exception
 
-        Public Sub New(ByVal message As String, ByVal inner As Exception)
+        Friend Sub New(ByVal message As String, ByVal inner As Exception)
             MyBase.New(message, inner)
         End Sub
     End Class
@@ -79,7 +79,7 @@ Namespace ActiproSoftware.SyntaxEditor
 
     Public Class Trigger
         Public Property Key As String
-        Public Property Character As Char
+        Friend Character As Char
     End Class
 
     Public Class SemanticVBDotNetParser
@@ -89,7 +89,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Inherits EventArgs
         Public ReadOnly Property Document As Document
 
-        Public Sub New(ByVal document As Document)
+        Friend Sub New(ByVal document As Document)
             Me.Document = document
         End Sub
     End Class
@@ -98,16 +98,16 @@ Namespace ActiproSoftware.SyntaxEditor
         Inherits EventArgs
         Public ReadOnly Property Language As SyntaxLanguage
 
-        Public Sub New(ByVal language As SyntaxLanguage)
+        Friend Sub New(ByVal language As SyntaxLanguage)
             Me.Language = language
         End Sub
     End Class
 
     Public Class AutoReplaceEventArgs
         Inherits EventArgs
-        Public ReadOnly Property Entry As AutoReplaceEntry
+        Friend ReadOnly Entry As AutoReplaceEntry
 
-        Public Sub New(ByVal entry As AutoReplaceEntry)
+        Friend Sub New(ByVal entry As AutoReplaceEntry)
             Me.Entry = entry
         End Sub
 
@@ -122,7 +122,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Public ReadOnly Property Source As String
         Public Property Text As String
 
-        Public Sub New(ByVal dataObject As IDataObject, ByVal source As String, ByVal text As String)
+        Friend Sub New(ByVal dataObject As IDataObject, ByVal source As String, ByVal text As String)
             Me.DataObject = dataObject
             Me.Source = source
             Me.Text = text
@@ -134,7 +134,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Public ReadOnly Property DisplayPosition As Position
         Public ReadOnly Property DisplayCharacterColumn As Integer
 
-        Public Sub New(ByVal displayPosition As Position, ByVal displayCharacterColumn As Integer)
+        Friend Sub New(ByVal displayPosition As Position, ByVal displayCharacterColumn As Integer)
             Me.DisplayPosition = displayPosition
             Me.DisplayCharacterColumn = displayCharacterColumn
         End Sub
@@ -142,9 +142,9 @@ Namespace ActiproSoftware.SyntaxEditor
 
     Public Class SmartIndentEventArgs
         Inherits EventArgs
-        Public Property IndentAmount As Integer
+        Friend IndentAmount As Integer
 
-        Public Sub New(ByVal indentAmount As Integer)
+        Friend Sub New(ByVal indentAmount As Integer)
             Me.IndentAmount = indentAmount
         End Sub
     End Class
@@ -153,7 +153,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Inherits EventArgs
         Public ReadOnly Property Trigger As Trigger
 
-        Public Sub New(ByVal trigger As Trigger)
+        Friend Sub New(ByVal trigger As Trigger)
             Me.Trigger = trigger
         End Sub
     End Class
@@ -162,7 +162,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Inherits EventArgs
         Public ReadOnly Property LineIndex As Integer
 
-        Public Sub New(ByVal lineIndex As Integer)
+        Friend Sub New(ByVal lineIndex As Integer)
             Me.LineIndex = lineIndex
         End Sub
     End Class
@@ -172,7 +172,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Public ReadOnly Property Token As Token
         Public Property ToolTipText As String = ""
 
-        Public Sub New(ByVal token As Token)
+        Friend Sub New(ByVal token As Token)
             Me.Token = token
         End Sub
     End Class
@@ -182,7 +182,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Public ReadOnly Property EventType As IncrementalSearchEventType
         Public ReadOnly Property ResultSet As FindReplaceResultSet
 
-        Public Sub New(ByVal eventType As IncrementalSearchEventType, ByVal resultSet As FindReplaceResultSet)
+        Friend Sub New(ByVal eventType As IncrementalSearchEventType, ByVal resultSet As FindReplaceResultSet)
             Me.EventType = eventType
             Me.ResultSet = resultSet
         End Sub

@@ -752,13 +752,13 @@ Namespace ActiproSoftware.SyntaxEditor
             End Get
         End Property
 
-        Public ReadOnly Property LastOffset As Integer
+        Friend ReadOnly Property LastOffset As Integer
             Get
                 Return EndOffset
             End Get
         End Property
 
-        Public ReadOnly Property Length As Integer
+        Friend ReadOnly Property Length As Integer
             Get
                 Return editor.SelectionLength
             End Get
@@ -942,10 +942,10 @@ Namespace ActiproSoftware.SyntaxEditor
 
     Public Class IntelliPromptMemberListItem
         Public Property Text As String
-        Public Property ImageIndex As Integer
-        Public Property Description As String
-        Public Property AutoCompletePreText As String
-        Public Property AutoCompletePostText As String = ""
+        Friend ImageIndex As Integer
+        Friend Description As String
+        Friend AutoCompletePreText As String
+        Friend AutoCompletePostText As String = ""
 
         Public Sub New(ByVal text As String, ByVal imageIndex As Integer, ByVal description As String)
             Me.Text = text

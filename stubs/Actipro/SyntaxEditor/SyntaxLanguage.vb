@@ -7,7 +7,7 @@ Imports System.Xml
 Namespace ActiproSoftware.SyntaxEditor
 
     Public Class SyntaxLanguageProperty
-        Public Property Key As String
+        Friend Key As String
         Public Property Value As String
     End Class
 
@@ -24,7 +24,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Public Property SemanticParser As Object
         Public ReadOnly Property Properties As New Dictionary(Of String, SyntaxLanguageProperty)
         Public ReadOnly Property AutoReplace As New List(Of AutoReplaceEntry)
-        Public ReadOnly Property Triggers As New List(Of Trigger)
+        Friend ReadOnly Triggers As New List(Of Trigger)
 
         Friend CommentStart As String = ""
         Friend CommentStartKey As String = "CommentStartToken"
@@ -222,7 +222,7 @@ Namespace ActiproSoftware.SyntaxEditor
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Token
+        Default Friend ReadOnly Property Item(ByVal index As Integer) As Token
             Get
                 Return items(index)
             End Get
@@ -275,7 +275,7 @@ Namespace ActiproSoftware.SyntaxEditor
     Public Class TextStream
         Private ReadOnly document As Document
 
-        Public Property Offset As Integer
+        Friend Offset As Integer
 
         Friend Sub New(ByVal document As Document, ByVal offset As Integer)
             Me.document = document
