@@ -553,6 +553,14 @@ Partial Public Class PreciseProject
         Me.ExecuteAppAction(PreciseProject.AppAction.FileNewProject)
     End Sub
 
+    Public Sub GPLImportProject()
+        Me.ExecuteAppAction(PreciseProject.AppAction.FileImport)
+    End Sub
+
+    Public Sub GPLExportProject()
+        Me.ExecuteAppAction(PreciseProject.AppAction.FileExport)
+    End Sub
+
     Public Sub GPLDebugMemoryFile(ByVal ProjectName As String, ByVal FileName As String)
         Dim sSrcCode As String
         Dim aReturn() As String

@@ -94,6 +94,7 @@ Partial Public Class GEdit
 
         Dim tempModIndex As CursorIndex
         tempModIndex = GetCursorInfo(moduleName, ModuleList)
+        If tempModIndex Is Nothing Then Exit Sub
 
         Dim stream As ActiproSoftware.SyntaxEditor.TokenStream
         stream = SyntaxEditor1.Document.GetTokenStream(SyntaxEditor1.Document.Tokens.IndexOf(SyntaxEditor1.SelectedView.Selection.FirstOffset))
@@ -123,7 +124,7 @@ Partial Public Class GEdit
                         pubOffset = temptoken.StartOffset
                     End If
                 ' The next module boundary ends the listing for this module.
-                Case "ModuleReservedWordToken", "EndModuleReserveWordToken"
+                Case "ModuleReservedWordToken", "EndModuleReservedWordToken"
                     stream.Position = 0
                 Case "SubReservedWordToken", "FunctionReservedWordToken"
                     Dim startoff As Integer
@@ -155,7 +156,7 @@ Partial Public Class GEdit
                                 If updateDefault = True Then If cbMethods.Text = "" Then cbMethods.Text = temptoken.Text
                                 done = True
                                 Exit While
-                            Case "EndModuleReserveWordToken", "ModuleReserveWordToken"
+                            Case "EndModuleReservedWordToken", "ModuleReservedWordToken"
                                 Exit Sub
                             Case "EndOfDocumentToken"
                                 done = True

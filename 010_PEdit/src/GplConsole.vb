@@ -38,7 +38,7 @@ Partial Public Class GplConsole
         ' Only Enter (character 13) sends a line; other keys just edit the text.
         If e.KeyChar = Chr(13) Then
             Dim CurrentLn As Integer
-            CurrentLn = Me.reConsole.GetLineFromCharIndex(Me.reConsole.SelectionStart) - 1
+            CurrentLn = Me.reConsole.GetLineFromCharIndex(Me.reConsole.SelectionStart)
             Dim sSend As String = Me.reConsole.Lines(CurrentLn)
             Dim Msg As New TcpGplEdit.Communications.MessageObj
             Try

@@ -250,7 +250,7 @@ Public Class GplRobot
 
             ' Raised on every poll while the value is non-empty, so subscribers see it again every
             ' five seconds until the prompt ends.
-            If dataIdObj.objDataValue.Length > 0 And Globals.UseWebPrompts Then
+            If dataIdObj.objStatusCode >= 0 And dataIdObj.objDataValue.Length > 0 And Globals.UseWebPrompts Then
                 RaiseEvent GplPromptActive()
             End If
 

@@ -44,7 +44,7 @@ Public Class GplStack
 		isUpdating = True
 		lvStack.BeginUpdate()
 		lvStack.Items.Clear()
-		If Not ThreadName Is Nothing OrElse ThreadName.Length <> 0 Then
+		If Not ThreadName Is Nothing AndAlso ThreadName.Length <> 0 Then
 			Dim Stack As New Communications.StackObj
 			Dim f As Integer
 			Stack = GPL.StackShow(ThreadName, -1)

@@ -79,6 +79,7 @@ Public Class GplThreading
             lvItem.SubItems.Add(tss.objProjectName)
             lvItem.SubItems.Add(tss.objFileName)
             lvItem.SubItems.Add(tss.objLineNumber)
+            lvItem.Selected = blnFound
             lvThreads.Sort()
         End If
 
@@ -180,7 +181,7 @@ Public Class GplThreading
     End Sub
 
     Private Sub lvThreads_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvThreads.SelectedIndexChanged
-        GPLUpdateThread("victor")
+        If lvThreads.SelectedItems.Count > 0 Then GPLUpdateThread(lvThreads.SelectedItems(0).Text)
     End Sub
 
     Private Sub lvThreads_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvThreads.DoubleClick

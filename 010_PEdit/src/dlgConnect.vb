@@ -12,7 +12,7 @@ Public Class dlgConnect
 
     Public WriteOnly Property GPLIpAddress() As String
         Set(ByVal Value As String)
-            lblAddress.Text = "Connect to the GPL controller at " & Value & "?"
+            lblAddress.Text = "Connect to the controller at " & Value & "?"
         End Set
     End Property
 End Class

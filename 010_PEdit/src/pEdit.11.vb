@@ -47,9 +47,9 @@ Partial Public Class pEdit
                     cmd = GPLCOMM.RunProject(proj_name, proj_name, True, True, 0, False)
                     If cmd.objStatusCode = 0 Then
                         UpdateThreadList()
-                        ' Selects the thread entry equal to the loaded project entry, so
+                        ' Selects the thread named like the loaded project, so
                         ' debugOpenDebugger below reads that thread.
-                        cbThreads.SelectedItem = cbLoadedProject.SelectedItem
+                        SelectComboBoxName(cbThreads, proj_name)
                         ' An empty override means the thread's own file and line are used.
                         debugOpenDebugger("", 0)
                     Else
@@ -285,13 +285,14 @@ G_Err:
     End Function
 
     ''' <summary>
-    ''' Third segment after splitting on / or \. "\GPL\Demo\Main.gpl" splits into "", "GPL", "Demo",
-    ''' "Main.gpl" and gives "Demo". Fewer than three segments give "".
+    ''' The folder holding the file, after splitting on / or \. "\GPL\Demo\Main.gpl" splits into "",
+    ''' "GPL", "Demo", "Main.gpl" and gives "Demo", as "/flash/projects/Demo/Main.gpl" does. Fewer
+    ''' than three segments give "".
     ''' </summary>
     Private Function GetProjectName(ByVal Path As String) As String
         Dim val As String() = Path.Split(New [Char]() {"/"c, "\"c})
         If val.Length > 2 Then
-            GetProjectName = val(2)
+            GetProjectName = val(val.Length - 2)
         Else
             GetProjectName = ""
         End If

@@ -103,7 +103,7 @@ Partial Public Class pEdit
                 UpdateThreadList()
                 UpdateTitleDisplay()
 
-            Case PEdit.AppAction.FilePreferences
+            Case PEdit.AppAction.FilePreferences, PEdit.AppAction.FileSetIp
                 Dim dlg As dlgPreferences = New dlgPreferences
                 Dim UserResponse As DialogResult
                 UserResponse = dlg.ShowDialog()
@@ -203,7 +203,7 @@ Partial Public Class pEdit
                     If Me.editor.Document.Lines(Me.editor.SelectedView.Selection.EndPosition.Line).Indicators.Contains(BookmarkIndicator.DefaultName) = True Then
                         Me.editor.Document.Lines(Me.editor.SelectedView.Selection.EndPosition.Line).Indicators.Clear(BookmarkIndicator.DefaultName)
                     Else
-                        Me.editor.Document.Indicators.Add(New BookmarkIndicator, Me.editor.SelectedView.Selection.FirstPosition.Line)
+                        Me.editor.Document.Indicators.Add(New BookmarkIndicator, Me.editor.SelectedView.Selection.EndPosition.Line)
                     End If
                 End If
 
@@ -517,18 +517,13 @@ Partial Public Class pEdit
     End Sub
 
     Private Sub ImportProject()
-        Dim result As DialogResult
-
-        FolderBrowserDialog1.Description = "Select a top level project folder to import"
-        result = FolderBrowserDialog1.ShowDialog()
-        If result = DialogResult.OK Then
-            MessageBox.Show("Copy from: " & FolderBrowserDialog1.SelectedPath & " Copy to: " & projectFolder)
-        End If
-
+        If twProject.Active = False Then twProject.Activate()
+        plProject.GPLImportProject()
     End Sub
 
     Private Sub ExportProject()
-
+        If twProject.Active = False Then twProject.Activate()
+        plProject.GPLExportProject()
     End Sub
 
     ''' <summary>
@@ -675,7 +670,7 @@ UpdateControls:
                                     saveAs = codeEdit.SyntaxEditor1.Document.Text
                                 End If
 
-                                plProject.GPLSaveFiles(gpltrack.OriginIs, GPLTrackCurrent.Path, "", saveAs)
+                                plProject.GPLSaveFiles(gpltrack.OriginIs, gpltrack.Path, "", saveAs)
                             End If
 
                             ' Answering No falls through: the document is hidden and dropped

@@ -323,7 +323,7 @@ go_round_again:
                     Next
                 End If
                 ' Finally, if the selname is nothing, just select the first option
-                If (Not loadedProjects Is Nothing) Then
+                If (Not loadedProjects Is Nothing) AndAlso loadedProjects.Length > 0 Then
                     SelectComboBoxName(cbLoadedProject, loadedProjects(0))
                 End If
             End If
@@ -815,7 +815,7 @@ selected_one_by_choice_or_default:
         ' Track the new document
         trackItem = New GPLTrackItem
         ' The leading "t" tells the save code to read the content from the object editor.
-        trackItem.TagName = "t" & Now
+        trackItem.TagName = "t" & Now.Ticks
         trackItem.FileName = titleName
         trackItem.Path = titlePath
         trackItem.OriginIs = origin

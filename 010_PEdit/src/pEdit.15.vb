@@ -532,7 +532,7 @@ NextToken:
 	End Sub
 
 	''' <summary>
-	''' If the selected thread has the project's name and its state is not 0, the run is
+	''' If the selected thread has the project's name and it is paused, the run is
 	''' continued. Otherwise running threads are stopped, memory files are saved, and the
 	''' project is compiled and then run.
 	''' </summary>
@@ -565,7 +565,7 @@ NextToken:
 				If SelThread.Length > 0 And SelThread.ToLower = ProjectName.ToLower Then
 
 					CurProjectThreadstatus = GetThreadObject(False, SelThread)
-					If CurProjectThreadstatus.objThreadState <> 0 Then
+					If CurProjectThreadstatus.objThreadState = TcpGplEdit.Communications.ThreadStatusObj.ThreadState.Paused Then
 						'thread is paused do a continue
 						ExecuteDebugAction(debugAction.debugContinue)
 						Exit Sub
@@ -578,7 +578,7 @@ NextToken:
 
 				If Not ProjectsThreadList Is Nothing Then
 					For I = 0 To ProjectsThreadList.Length - 1
-						If ProjectsThreadStatus(I) = 0 Then
+						If ProjectsThreadStatus(I) = TcpGplEdit.Communications.ThreadStatusObj.ThreadState.Running Then
 							'running thread need to force it to stop
 							GPLCOMM.ThreadStop(ProjectsThreadList(I))
 						End If

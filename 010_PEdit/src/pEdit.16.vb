@@ -197,8 +197,8 @@ Partial Public Class pEdit
         'so, we do the next bit becasue when it closes it does displays a modal msgbox.
         '
         '
-        window = Me.DWM.ActiveDocument.Key.Substring(0, 1)
-        ' The first character of the active document's key tells which kind of window is closing,
+        window = e.DocumentWindow.Key.Substring(0, 1)
+        ' The first character of the closing window's key tells which kind of window it is,
         ' so new document kinds need a distinct key prefix to be handled here.
         Select Case window
             Case Globals.EPrefix

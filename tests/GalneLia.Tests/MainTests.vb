@@ -128,14 +128,14 @@ Public Class MainTests
     Public Sub CheckBoxesShowOrHideTracesAndNormalizeScalesThemToHundred()
         Start()
         Load(pdl)
-        Rows()(1).CheckBoxState = False
+        Raise(Find(Of CheckBox)("chkState", Rows()(0)), "OnClick", EventArgs.Empty)
         Assert.Equal(2, CType(main.Graph.value, Double(,)).GetLength(0))
-        Assert.Equal({ColorTranslator.ToOle(Color.Red), ColorTranslator.ToOle(Color.Green)}, CType(main.Graph.PlotColors, Integer()))
-        main.chkNormalize.Checked = True
+        Assert.Equal({ColorTranslator.ToOle(Color.Blue), ColorTranslator.ToOle(Color.Green)}, CType(main.Graph.PlotColors, Integer()))
+        Raise(main.chkNormalize, "OnClick", EventArgs.Empty)
         Dim traces As Double(,) = CType(main.Graph.value, Double(,))
         Assert.Equal(0, traces.Cast(Of Double).Min())
         Assert.Equal(100, traces.Cast(Of Double).Max())
-        Assert.Equal(50, traces(0, 50))
+        Assert.Equal({25.0, 50.0}, {traces(0, 25), traces(1, 3)})
         Assert.Equal("102.5..-2.5", main.txtRange_0.Text & ".." & main.txtRange_1.Text)
     End Sub
 
@@ -165,7 +165,8 @@ Public Class MainTests
     Public Sub ClickShowsValuesDragZoomsInAndZoomOutKeepsTheEnd()
         Start()
         Load(pdl)
-        ' The stand-in chart plots between x 33 and 496 and y 20 and 326: x 496 is the last sample.
+        ' At its designed size the stand-in chart plots between x 33 and 496 and y 20 and 326.
+        main.Graph.Size = New Size(582, 344)
         Raise(main.Graph, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 496, 100, 0))
         Assert.Equal({"(100)", "(150)", "(2)"}, Rows().Select(Function(r) RowText(r, "lblValue")))
         Assert.Equal("0.5000 sec.", main.lblSampleTime.Text)

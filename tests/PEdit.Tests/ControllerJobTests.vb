@@ -1,0 +1,385 @@
+Imports System.IO
+Imports System.Reflection
+Imports ActiproSoftware.SyntaxEditor
+Imports PEdit
+Imports TcpGplEdit
+Imports Xunit
+
+' The editor's controller jobs, each started from the main window against the stand-in controller and the FTP server,
+' at the address the user sets with File > Set IP Address (the preferences): 127.0.0.1.
+Public Class ControllerJobTests
+    Private Shared ReadOnly Disk As String = If(Environment.GetEnvironmentVariable("CONTROLLER_DISK"), "/tmp/controller-disk")
+    ' Lines: 3 Dim, 4 count = 5, 5 WriteLine, 6-8 a loop that runs until stopped.
+    Private Const Program As String = "Module Main" & vbLf & "    Public Sub Main" & vbLf & "        Dim count As Integer" & vbLf &
+        "        count = 5" & vbLf & "        Console.WriteLine(""Count "" & count)" & vbLf & "        Do" & vbLf &
+        "            count = 6" & vbLf & "        Loop" & vbLf & "    End Sub" & vbLf & "End Module" & vbLf
+
+    Private Shared Sub StartStandIns()
+        Try
+            Using c As New Net.Sockets.TcpClient("127.0.0.1", 1402)
+            End Using
+            Using c As New Net.Sockets.TcpClient("127.0.0.1", 21)
+            End Using
+        Catch
+            Dim repo As String = AppDomain.CurrentDomain.BaseDirectory
+            While Not File.Exists(Path.Combine(repo, "GuidanceTools.slnx"))
+                repo = Path.GetDirectoryName(repo.TrimEnd("/"c))
+            End While
+            Process.Start("bash", Path.Combine(repo, "stubs/start-stand-ins.sh")).WaitForExit()
+        End Try
+    End Sub
+
+    ' A project on the controller's flash as the editor writes one: Project.gpr naming Main.gpl.
+    Private Shared Sub MakeProject(ByVal name As String)
+        Dim folder As String = Path.Combine(Disk, "flash/projects", name)
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "Project.gpr"), "ProjectBegin" & vbCrLf & "ProjectName=""" & name & """" & vbCrLf &
+                          "ProjectStart=""Main""" & vbCrLf & "ProjectSource=""Main.gpl""" & vbCrLf & "ProjectEnd" & vbCrLf)
+        File.WriteAllText(Path.Combine(folder, "Main.gpl"), Program)
+    End Sub
+
+    ' Sets the address in the preferences with File > Set IP Address.
+    Private Shared Sub SetAddress(ByVal frm As pEdit, ByVal answers As ModalAnswerer, ByVal address As String)
+        answers.OnDialog = Sub(f)
+                               f.Controls.Find("txtIPAddress", True)(0).Text = address
+                               Press(f, "btnApply")
+                           End Sub
+        frm.fileSetIpMenuItem.PerformClick()
+    End Sub
+
+    Private Shared Sub Press(ByVal f As Form, ByVal button As String)
+        CType(f.Controls.Find(button, True)(0), Button).PerformClick()
+    End Sub
+
+    ' Starts the editor, sets the address, connects with File > Connect and hands the window on; the projects named
+    ' are made on the flash first and taken away from the controller (memory, threads, flash) at the end.
+    Private Shared Sub Connected(ByVal use As Action(Of pEdit, ModalAnswerer), ByVal ParamArray projects() As String)
+        StartStandIns()
+        For Each p As String In projects
+            MakeProject(p)
+        Next
+        Try
+            Using answers As New ModalAnswerer(DialogResult.No)
+                StartupTests.RunMain(answers, Sub(frm)
+                                                  SetAddress(frm, answers, "127.0.0.1")
+                                                  answers.OnDialog = Sub(f) Press(f, "btnConnect")
+                                                  frm.fileConnectMenuItem.PerformClick()
+                                                  answers.OnDialog = Nothing
+                                                  Try
+                                                      use(frm, answers)
+                                                  Catch ex As Exception
+                                                      Throw New Exception(ex.ToString())
+                                                  End Try
+                                                  answers.Answer = DialogResult.No
+                                              End Sub)
+            End Using
+        Finally
+            Dim comm As New Communications
+            If comm.Connect("127.0.0.1", "1402") Then
+                For Each p As String In projects
+                    comm.UnloadProject(p)
+                Next
+                comm.DisConnect()
+            End If
+            For Each p As String In projects
+                For Each folder As String In {Path.Combine(Disk, "flash/projects", p), Path.Combine(Disk, "GPL", p)}
+                    If Directory.Exists(folder) Then Directory.Delete(folder, True)
+                Next
+            Next
+        End Try
+    End Sub
+
+    Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+        Dim f As FieldInfo = owner.GetType().GetField(name, flags)
+        If f IsNot Nothing Then Return CType(f.GetValue(owner), T)
+        Return CType(owner.GetType().GetProperty(name, flags).GetValue(owner), T)
+    End Function
+
+    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, New Object() {e})
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 5)
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until done() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ' The project manager's tree ("tvProjects" or "tvMemory"): the node at "GPL Flash/Name/Main.gpl", each part matched
+    ' by its start, expanded on the way and selected with the mouse as the user does; then the context menu entry.
+    Private Shared Sub ProjectMenu(ByVal frm As pEdit, ByVal tree As String, ByVal treePath As String, ByVal entry As String)
+        Dim tv As TreeView = CType(Field(Of Control)(frm, "plProject").Controls.Find(tree, True)(0), TreeView)
+        Dim nodes As TreeNodeCollection = tv.Nodes
+        Dim found As TreeNode = Nothing
+        For Each part As String In treePath.Split("/"c)
+            found = nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith(part))
+            found.Expand()
+            nodes = found.Nodes
+        Next
+        Dim r As Rectangle = found.Bounds
+        Raise(tv, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + r.Height \ 2, 0))
+        Raise(tv, "OnClick", EventArgs.Empty)
+        If entry IsNot Nothing Then tv.ContextMenu.MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = entry).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' Loads a flash project into the controller's memory from the project manager and picks it in the Project drop-down.
+    Private Shared Sub LoadProject(ByVal frm As pEdit, ByVal name As String)
+        ProjectMenu(frm, "tvProjects", "GPL Flash/" & name, "Load Project to controller memory")
+        Raise(frm.cbLoadedProject, "OnDropDown", EventArgs.Empty)
+        frm.cbLoadedProject.SelectedItem = frm.cbLoadedProject.Items.Cast(Of String).First(Function(s) s.StartsWith(name))
+        Raise(frm.cbLoadedProject, "OnSelectionChangeCommitted", EventArgs.Empty)
+    End Sub
+
+    Private Shared Function Editor(ByVal frm As pEdit) As SyntaxEditor
+        Return CType(frm.DWM.ActiveDocument.Child, GEdit).SyntaxEditor1
+    End Function
+
+    ' The one-based line of the current-line (debug) indicator in the active editor, 0 without one.
+    Private Shared Function DebugLine(ByVal frm As pEdit) As Integer
+        Dim ed As SyntaxEditor = Editor(frm)
+        For i As Integer = 0 To ed.Document.Lines.Count - 1
+            If ed.Document.Lines(i).Indicators.Contains("debug") Then Return i + 1
+        Next
+        Return 0
+    End Function
+
+    Private Shared Function Output(ByVal frm As pEdit) As String
+        Return Field(Of Control)(frm, "plOutput").Controls.Find("reOutput", True)(0).Text
+    End Function
+
+    Private Shared Sub Debug(ByVal frm As pEdit, ByVal button As ToolBarButton)
+        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.tbDebug, {New ToolBarButtonClickEventArgs(button)})
+        Application.DoEvents()
+    End Sub
+
+    ' Starts Cj project with break: paused on its first statement, the memory file opened at that line.
+    Private Shared Sub StartWithBreak(ByVal frm As pEdit, ByVal name As String)
+        LoadProject(frm, name)
+        frm.debugStartBreakMenuItem.PerformClick()
+        WaitFor(Function() frm.DWM.ActiveDocument IsNot Nothing AndAlso DebugLine(frm) = 3)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectsToTheAddressSetAndDisconnectSavesEachEditedFileToItsOwnPath()
+        Connected(Sub(frm, answers)
+                      Assert.Contains("Connected: 10417, 127.0.0.1", frm.Text)
+                      Assert.Contains("Connected", Output(frm))
+                      LoadProject(frm, "Cjsave")
+                      LoadProject(frm, "Cjsave2")
+                      ProjectMenu(frm, "tvMemory", "Cjsave/Main.gpl", "E&dit")
+                      Editor(frm).Document.Text = "' first" & vbCrLf & Program
+                      ProjectMenu(frm, "tvMemory", "Cjsave2/Main.gpl", "E&dit")
+                      Editor(frm).Document.Text = "' second" & vbCrLf & Program
+                      answers.Answer = DialogResult.Yes
+                      frm.fileDisconnectMenuItem.PerformClick()
+                      Assert.DoesNotContain("Connected", frm.Text)
+                      Assert.StartsWith("' first", File.ReadAllText(Path.Combine(Disk, "GPL/Cjsave/Main.gpl")))
+                      Assert.StartsWith("' second", File.ReadAllText(Path.Combine(Disk, "GPL/Cjsave2/Main.gpl")))
+                  End Sub, "Cjsave", "Cjsave2")
+    End Sub
+
+    <Fact>
+    Public Sub AWrongAddressEndsInTheConnectionFailureMessage()
+        StartStandIns()
+        Using answers As New ModalAnswerer(DialogResult.OK)
+            StartupTests.RunMain(answers, Sub(frm)
+                                              SetAddress(frm, answers, "127.0.0.2")
+                                              Dim shown As Integer = 0
+                                              answers.OnDialog = Sub(f)
+                                                                     shown += 1
+                                                                     f.Tag = Nothing
+                                                                     Press(f, If(shown = 1, "btnConnect", "btnCancel"))
+                                                                 End Sub
+                                              frm.fileConnectMenuItem.PerformClick()
+                                              Assert.DoesNotContain("Connected", frm.Text)
+                                          End Sub)
+            Assert.Contains(answers.Seen, Function(s) s.StartsWith("Connection Failure: The connection attempt has failed."))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FilesOpenFromBothManagersAndSaveBackAndFileNewMakesAProject()
+        Connected(Sub(frm, answers)
+                      ProjectMenu(frm, "tvProjects", "GPL Flash/Cjfiles/Main.gpl", "E&dit")
+                      Assert.Equal(Program, Editor(frm).Document.Text)
+                      Editor(frm).Document.Text = "' from the project manager" & vbCrLf & Program
+                      frm.fileSaveMenuItem.PerformClick()
+                      Assert.StartsWith("' from the project manager", File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjfiles/Main.gpl")))
+
+                      Dim tv As TreeView = Field(Of Control)(frm, "plFileManager").Controls.OfType(Of TreeView)().First()
+                      Dim node As TreeNode = tv.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "flash")
+                      For Each part As String In {"projects", "Cjfiles", "Project.gpr"}
+                          node.Expand()
+                          node = node.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = part)
+                      Next
+                      tv.SelectedNode = node
+                      tv.ContextMenu.MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = "Edit File").PerformClick()
+                      Assert.Equal("Project.gpr", frm.DWM.ActiveDocument.Text)
+                      Editor(frm).Document.Text = Editor(frm).Document.Text.Replace("ProjectEnd", "' from the file manager" & vbCrLf & "ProjectEnd")
+                      frm.fileSaveMenuItem.PerformClick()
+                      Assert.Contains("' from the file manager", File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjfiles/Project.gpr")))
+
+                      ProjectMenu(frm, "tvProjects", "GPL Flash", Nothing)
+                      answers.OnDialog = Sub(f)
+                                             f.Controls.Find("txtProjectName", True)(0).Text = "Cjnew"
+                                             Press(f, "btnAdd")
+                                         End Sub
+                      frm.fileNewMenuItem.PerformClick()
+                      Assert.True(File.Exists(Path.Combine(Disk, "flash/projects/Cjnew/Project.gpr")))
+                  End Sub, "Cjfiles", "Cjnew")
+    End Sub
+
+    <Fact>
+    Public Sub ImportAndExportFromTheFileMenuCopyAProjectInAndOut()
+        Dim outside As String = Path.Combine(Path.GetTempPath(), "cj-export-" & Guid.NewGuid.ToString("N"))
+        Dim source As String = Path.Combine(Path.GetTempPath(), "cj-import-" & Guid.NewGuid.ToString("N"), "Cjimport")
+        Directory.CreateDirectory(outside)
+        Directory.CreateDirectory(source)
+        File.WriteAllText(Path.Combine(source, "Project.gpr"), "ProjectBegin" & vbCrLf & "ProjectName=""Cjimport""" & vbCrLf & "ProjectSource=""Main.gpl""" & vbCrLf & "ProjectEnd" & vbCrLf)
+        File.WriteAllText(Path.Combine(source, "Main.gpl"), Program)
+        Try
+            Connected(Sub(frm, answers)
+                          Dim pick = Sub(folder As String)
+                                         answers.OnDialog = Sub(f)
+                                                                Field(Of FolderBrowserDialog)(Field(Of Object)(frm, "plProject"), "FolderBrowserDialog1").SelectedPath = folder
+                                                                f.DialogResult = DialogResult.OK
+                                                            End Sub
+                                     End Sub
+                          ProjectMenu(frm, "tvProjects", "GPL Flash", Nothing)
+                          pick(source)
+                          frm.FileImportProjectMenuItem.PerformClick()
+                          WaitFor(Function() File.Exists(Path.Combine(Disk, "flash/projects/Cjimport/Main.gpl")))
+                          Assert.Equal(Program, File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjimport/Main.gpl")))
+
+                          ProjectMenu(frm, "tvProjects", "GPL Flash/Cjexport", Nothing)
+                          pick(outside)
+                          frm.FileExportProjectMenuItem.PerformClick()
+                          WaitFor(Function() File.Exists(Path.Combine(outside, "Cjexport/Main.gpl")))
+                          Assert.Equal(Program, File.ReadAllText(Path.Combine(outside, "Cjexport/Main.gpl")))
+                      End Sub, "Cjimport", "Cjexport")
+        Finally
+            Directory.Delete(outside, True)
+            Directory.Delete(Path.GetDirectoryName(source), True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CompileRunAndStartWithBreakShowTheThread()
+        Connected(Sub(frm, answers)
+                      LoadProject(frm, "Cjrun")
+                      frm.cmDebugCompileOnlyMenuItem.PerformClick()
+                      Assert.Contains("Compile Project: Cjrun", Output(frm))
+                      Assert.Contains("Status: 0:Success", Output(frm))
+                      frm.debugStartMenuItem.PerformClick()
+                      WaitFor(Function() Output(frm).Contains("Count 5"))
+                      Assert.Contains("Count 5", Output(frm))
+                      Raise(frm.cbThreads, "OnDropDown", EventArgs.Empty)
+                      Assert.Contains("Cjrun - Running", frm.cbThreads.Items.Cast(Of String))
+                      frm.debugStopAllMenuItem.PerformClick()
+                      frm.debugStartBreakMenuItem.PerformClick()
+                      WaitFor(Function() frm.DWM.ActiveDocument IsNot Nothing AndAlso DebugLine(frm) = 3)
+                      Assert.Equal("Cjrun - Paused", frm.cbThreads.SelectedItem)
+                      Assert.Equal("Main.gpl", frm.DWM.ActiveDocument.Text)
+                      Assert.Equal(3, DebugLine(frm))
+                  End Sub, "Cjrun")
+    End Sub
+
+    <Fact>
+    Public Sub SteppingContinuePauseStopAndSetNextLineMoveTheCurrentLine()
+        Connected(Sub(frm, answers)
+                      StartWithBreak(frm, "Cjstep")
+                      Debug(frm, frm.tbStepOver)
+                      WaitFor(Function() DebugLine(frm) = 4)
+                      Assert.Equal(4, DebugLine(frm))
+                      Debug(frm, frm.tbStepInto)
+                      WaitFor(Function() DebugLine(frm) = 5)
+                      Assert.Equal(5, DebugLine(frm))
+                      Debug(frm, frm.tbStepOut)
+                      WaitFor(Function() DebugLine(frm) = 6)
+                      Assert.Equal(6, DebugLine(frm))
+                      Editor(frm).SelectedView.GoToLine(3)
+                      Debug(frm, frm.tbGoto)
+                      Assert.Equal(4, DebugLine(frm))
+                      Debug(frm, frm.tbStart)
+                      WaitFor(Function() Output(frm).Contains("Count 5"))
+                      Debug(frm, frm.tbPause)
+                      WaitFor(Function() CStr(frm.cbThreads.SelectedItem) = "Cjstep - Paused")
+                      Assert.Equal("Cjstep - Paused", frm.cbThreads.SelectedItem)
+                      Assert.InRange(DebugLine(frm), 6, 8)
+                      Debug(frm, frm.tbStop)
+                      WaitFor(Function() CStr(frm.cbThreads.SelectedItem) = "Cjstep - Idle")
+                      Assert.Equal("Cjstep - Idle", frm.cbThreads.SelectedItem)
+                  End Sub, "Cjstep")
+    End Sub
+
+    <Fact>
+    Public Sub BreakpointsAreSetFromTheMarginAndToggleAndCleared()
+        Dim breaks = Function() GPLCOMM.BreakPointShow().ObjFileLine
+        Connected(Sub(frm, answers)
+                      LoadProject(frm, "Cjbreak")
+                      ProjectMenu(frm, "tvMemory", "Cjbreak/Main.gpl", "E&dit")
+                      Dim ed As SyntaxEditor = Editor(frm)
+                      Dim margin As Control = ed.Controls.Cast(Of Control).First(Function(c) c.GetType().Name = "MarginPanel")
+                      Dim box As RichTextBox = ed.Controls.OfType(Of RichTextBox)().First()
+                      Raise(margin, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, box.GetPositionFromCharIndex(box.GetFirstCharIndexFromLine(3)).Y + 2, 0))
+                      ed.SelectedView.GoToLine(4)
+                      frm.debugToggleBreakMenuItem.PerformClick()
+                      Assert.Equal({4, 5}, breaks().OrderBy(Function(n) n))
+                      Assert.True(ed.Document.Lines(3).Indicators.Contains("break3") AndAlso ed.Document.Lines(4).Indicators.Contains("break4"))
+                      frm.debugClearModule.PerformClick()
+                      Assert.Null(breaks())
+                      frm.debugToggleBreakMenuItem.PerformClick()
+                      frm.debugClearBreakMenuItem.PerformClick()
+                      Assert.Null(breaks())
+                  End Sub, "Cjbreak")
+    End Sub
+
+    <Fact>
+    Public Sub EvaluateAndQuickInfoShowAVariableWhilePaused()
+        Connected(Sub(frm, answers)
+                      StartWithBreak(frm, "Cjeval")
+                      Debug(frm, frm.tbStepOver)
+                      Debug(frm, frm.tbStepOver)
+                      Dim g As GEdit = CType(frm.DWM.ActiveDocument.Child, GEdit)
+                      Dim at As Integer = Program.IndexOf("count = 5")
+                      g.SyntaxEditor1.Controls.OfType(Of RichTextBox)().First().Select(at, 5)
+                      g.EditorEvaluatorMenuItem.PerformClick()
+                      Dim eval As dlgEvaluate = Application.OpenForms.OfType(Of dlgEvaluate)().First()
+                      Assert.Equal("5", eval.txtResult.Text)
+                      Dim args = CType(Activator.CreateInstance(GetType(IntelliPromptQuickInfoEventArgs), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {g.SyntaxEditor1.Document.Tokens.GetTokenAtOffset(at + 1)}, Nothing), IntelliPromptQuickInfoEventArgs)
+                      Dim handler = CType(GetType(SyntaxEditor).GetField("IntelliPromptQuickInfoRequestedEvent", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g.SyntaxEditor1), [Delegate])
+                      handler.DynamicInvoke(g.SyntaxEditor1, args)
+                      Assert.Equal("5", args.ToolTipText)
+                  End Sub, "Cjeval")
+    End Sub
+
+    <Fact>
+    Public Sub TheThreadDropDownOpensTheEditorAtThePausedLine()
+        Connected(Sub(frm, answers)
+                      StartWithBreak(frm, "Cjdrop")
+                      Debug(frm, frm.tbStepOver)
+                      frm.DWM.ActiveDocument.Close()
+                      Raise(frm.cbThreads, "OnDropDown", EventArgs.Empty)
+                      frm.cbThreads.SelectedItem = "Cjdrop - Paused"
+                      Raise(frm.cbThreads, "OnSelectionChangeCommitted", EventArgs.Empty)
+                      Assert.Equal("Main.gpl", frm.DWM.ActiveDocument.Text)
+                      Assert.Equal(4, DebugLine(frm))
+                  End Sub, "Cjdrop")
+    End Sub
+
+    <Fact>
+    Public Sub ThePanicButtonTurnsTheRobotPowerOff()
+        Dim power As New Communications.DataIDObj With {.objDataID = 241, .objDataUnit1 = -1}
+        Connected(Sub(frm, answers)
+                      power.objDataValue = 1
+                      GPLCOMM.DataIdPut(power)
+                      GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.toolBar, {New ToolBarButtonClickEventArgs(frm.robPanic)})
+                      GPLCOMM.DataIdGet(power)
+                  End Sub)
+        Assert.Equal("0", CStr(power.objDataValue))
+    End Sub
+End Class

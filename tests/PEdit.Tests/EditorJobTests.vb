@@ -1,0 +1,169 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports ActiproSoftware.SyntaxEditor
+Imports PEdit
+Imports Xunit
+
+' The editor's own jobs, each started from the main window's menu as a user starts it, with no controller.
+Public Class EditorJobTests
+    Private Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "pedit-editor-jobs")
+    Private Const Source As String = "' demo" & vbLf & "Module Demo" & vbLf & "    Public Sub Main()" & vbLf &
+        "        Dim s As String = ""hi""" & vbLf & "    End Sub" & vbLf & "    Sub Other()" & vbLf & "    End Sub" & vbLf & "End Module" & vbLf
+
+    Private Shared Function EditorOf(ByVal frm As pEdit) As SyntaxEditor
+        Return CType(GetType(pEdit).GetProperty("editor", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), SyntaxEditor)
+    End Function
+
+    Private Shared Function Box(ByVal frm As pEdit) As RichTextBox
+        Return EditorOf(frm).Controls.OfType(Of RichTextBox)().First()
+    End Function
+
+    ' Opens a drop-down list of the toolbar as its button does.
+    Private Shared Sub Popup(ByVal menu As ContextMenu)
+        GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
+    End Sub
+
+    ' Types the file name into the open or save dialog and presses its Open or Save button.
+    Private Shared Sub FileDialogAnswers(ByVal answers As ModalAnswerer, ByVal fileName As String)
+        answers.OnDialog = Sub(f As Form)
+                               f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = fileName
+                               f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                           End Sub
+    End Sub
+
+    ' Opens the main window as Sub Main does after its one-time start (Main itself names its thread, which a
+    ' process does once), answers the start's dialogs, hands the window on and closes it.
+    Private Shared Sub Run(ByVal answers As ModalAnswerer, ByVal use As Action(Of pEdit))
+        Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        Startup.GetAssemblyInfo()
+        Dim frm As New pEdit
+        Try
+            frm.Show()
+            While Not answers.Seen.Contains("Connect")
+                Application.DoEvents()
+            End While
+            use(frm)
+        Finally
+            frm.Close()
+            Application.DoEvents()
+        End Try
+    End Sub
+
+    ' Starts the editor and opens a fresh copy of text with File > Open, then hands on the main window.
+    Private Shared Sub WithOpenFile(ByVal use As Action(Of pEdit, ModalAnswerer, String), Optional ByVal name As String = "demo.gpl", Optional ByVal text As String = Source)
+        Directory.CreateDirectory(Folder)
+        Dim file As String = Path.Combine(Folder, name)
+        System.IO.File.WriteAllText(file, text)
+        Using answers As New ModalAnswerer(DialogResult.No)
+            Run(answers, Sub(frm)
+                             FileDialogAnswers(answers, file)
+                             frm.fileOpenMenuItem.PerformClick()
+                             answers.OnDialog = Nothing
+                             Application.DoEvents()
+                             use(frm, answers, file)
+                         End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenEditAndSaveALocalFile()
+        WithOpenFile(Sub(frm, answers, file)
+                         Assert.StartsWith("demo.gpl", frm.DWM.ActiveDocument.Text)
+                         Assert.Equal(Source, EditorOf(frm).Document.Text)
+                         Box(frm).Select(0, 0)
+                         Box(frm).SelectedText = "' edited" & vbLf
+                         frm.fileSaveMenuItem.PerformClick()
+                         Assert.Equal("' edited" & vbCrLf & Source.Replace(vbLf, vbCrLf), System.IO.File.ReadAllText(file))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GplIsColouredAndTheDropDownsListAndJumpToModulesAndMethods()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim b As RichTextBox = Box(frm)
+                         b.Select(Source.IndexOf("Module"), 6)
+                         Assert.Equal(Color.Blue.ToArgb(), b.SelectionColor.ToArgb())
+                         b.Select(0, 6)
+                         Assert.Equal(Color.Green.ToArgb(), b.SelectionColor.ToArgb())
+                         b.Select(Source.IndexOf("""hi"""), 4)
+                         Assert.Equal(Color.Maroon.ToArgb(), b.SelectionColor.ToArgb())
+                         Dim g As GEdit = CType(frm.DWM.ActiveDocument.Child, GEdit)
+                         g.PEInitCombo()
+                         Assert.Equal({"Demo"}, g.cbModule.Items.Cast(Of String)().ToArray())
+                         Assert.Equal({"Main", "Other"}, g.cbMethods.Items.Cast(Of String)().ToArray())
+                         g.cbMethods.SelectedItem = "Other"
+                         Assert.Equal(Source.IndexOf("Sub Other"), EditorOf(frm).Caret.Offset)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsHtmlAndRtfPreviewSetupAndPrint()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim exe As String = Path.GetDirectoryName(Application.ExecutablePath)
+                         frm.fileSaveAsHtmlMenuItem.PerformClick()
+                         Assert.Contains("<span style=""color: #0000FF"">Module</span>", System.IO.File.ReadAllText(Path.Combine(exe, "export.html")))
+                         frm.fileSaveAsRtfMenuItem.PerformClick()
+                         Assert.StartsWith("{\rtf1", System.IO.File.ReadAllText(Path.Combine(exe, "export.rtf")))
+                         frm.filePrintPreviewMenuItem.PerformClick()
+                         frm.filePageSetupMenuItem.PerformClick()
+                         Assert.Contains("Print Preview", answers.Seen)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EditingCommandsAndUndoRedoLists()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim ed As SyntaxEditor = EditorOf(frm)
+                         Dim b As RichTextBox = Box(frm)
+                         b.Select(Source.IndexOf("Dim"), 3)
+                         frm.editMakeLowercaseMenuItem.PerformClick()
+                         frm.editCommentSelectionMenuItem.PerformClick()
+                         Assert.Contains("'        dim s", ed.Document.Text)
+                         frm.editUncommentSelectionMenuItem.PerformClick()
+                         b.Select(Source.IndexOf("Public"), 20)
+                         frm.editIndentMenuItem.PerformClick()
+                         Assert.Contains(vbTab & "        dim s", ed.Document.Text)
+                         frm.editOutdentMenuItem.PerformClick()
+                         Popup(frm.undoNames)
+                         Assert.Equal({"Outdent", "Indent", "Uncomment Lines", "Comment Lines", "Change Casing"},
+                                      {frm.undoName1MenuItem.Text, frm.undoName2MenuItem.Text, frm.undoName3MenuItem.Text, frm.undoName4MenuItem.Text, frm.undoName5MenuItem.Text})
+                         frm.undoName5MenuItem.PerformClick()
+                         Assert.Equal(Source, ed.Document.Text)
+                         Popup(frm.redoNames)
+                         Assert.Equal("Change Casing", frm.redoName1MenuItem.Text)
+                         frm.redoName1MenuItem.PerformClick()
+                         b.Select(Source.IndexOf("Dim"), 3)
+                         frm.editMakeUppercaseMenuItem.PerformClick()
+                         frm.editCutMenuItem.PerformClick()
+                         b.Select(0, 0)
+                         frm.editPasteMenuItem.PerformClick()
+                         Assert.StartsWith("DIM' demo", ed.Document.Text)
+                         frm.EditLineNumberMenuItem.PerformClick()
+                         Assert.False(ed.LineNumberMarginVisible)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BookmarksToggleNextPreviousAndClear()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim ed As SyntaxEditor = EditorOf(frm)
+                         ' A selection over lines 2 and 3 marks the line its end is on, and the same toggle unmarks it.
+                         Box(frm).Select(Source.IndexOf("Module"), Source.IndexOf("Public") - Source.IndexOf("Module"))
+                         frm.editToggleBookmarkMenuItem.PerformClick()
+                         Assert.True(ed.Document.Lines(2).Indicators.Contains(BookmarkIndicator.DefaultName))
+                         frm.editToggleBookmarkMenuItem.PerformClick()
+                         Assert.Equal(0, ed.Document.Indicators.Count)
+                         For Each line As Integer In {1, 5}
+                             ed.SelectedView.GoToLine(line)
+                             frm.editToggleBookmarkMenuItem.PerformClick()
+                         Next
+                         frm.editNextBookmarkMenuItem.PerformClick()
+                         Assert.Equal(1, ed.Caret.Position.Line)
+                         frm.editPreviousBookmarkMenuItem.PerformClick()
+                         Assert.Equal(5, ed.Caret.Position.Line)
+                         frm.editClearBookmarksMenuItem.PerformClick()
+                         Assert.Equal(0, ed.Document.Indicators.Count)
+                     End Sub)
+    End Sub
+End Class

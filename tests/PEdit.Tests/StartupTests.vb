@@ -1,0 +1,92 @@
+Imports System.IO
+Imports System.Threading
+Imports Microsoft.Win32
+Imports PEdit
+Imports Xunit
+
+' Starts the editor as its Sub Main does, behind a running trial, and looks at the main window it opens.
+Public Class StartupTests
+
+    ' The trial's start date as the code stores it: each character of the date's text moved up by two.
+    Private Shared Sub StoreTrialStart(ByVal started As Date)
+        Registry.ClassesRoot.DeleteSubKeyTree("MelviNex", False)
+        Dim stored As String = ""
+        For Each c As Char In CStr(started)
+            stored &= Chr(Asc(c) + 2)
+        Next
+        Registry.ClassesRoot.CreateSubKey("System.Options").SetValue("bios", stored)
+    End Sub
+
+    ' Runs Sub Main on a thread of its own (Main names its thread, which a thread allows once), with
+    ' answers made there for the dialogs it shows. Once the main window is up and its start (the licence
+    ' check and the connect prompt) is over, hands the window and the answers to use, then closes the
+    ' window, which ends Main. Returns the answers, whose Seen lists the dialogs of the whole run.
+    Friend Shared Function RunMain(ByVal answer As DialogResult, ByVal use As Action(Of pEdit, ModalAnswerer)) As ModalAnswerer
+        ' The program reads its data files from the working folder, as when started in its own folder.
+        Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        Dim answers As ModalAnswerer = Nothing
+        Dim failure As Exception = Nothing
+        Dim main As New Thread(Sub()
+                                   Dim frm As pEdit = Nothing
+                                   Dim started As Boolean = False
+                                   answers = New ModalAnswerer(answer)
+                                   Using look As New System.Windows.Forms.Timer With {.Interval = 100}
+                                       AddHandler look.Tick, Sub()
+                                                                 If frm Is Nothing Then
+                                                                     frm = Application.OpenForms.OfType(Of pEdit)().FirstOrDefault()
+                                                                     ' Runs after the window's own splash timer handler, which does the start.
+                                                                     If frm IsNot Nothing Then AddHandler frm.TimerSplash.Tick, Sub() started = True
+                                                                 End If
+                                                                 If Not started Then Return
+                                                                 look.Stop()
+                                                                 Try
+                                                                     use(frm, answers)
+                                                                 Catch ex As Exception
+                                                                     failure = ex
+                                                                 End Try
+                                                                 frm.Close()
+                                                             End Sub
+                                       look.Start()
+                                       Startup.Main()
+                                   End Using
+                                   answers.Dispose()
+                               End Sub)
+        main.SetApartmentState(ApartmentState.STA)
+        main.Start()
+        main.Join()
+        If failure IsNot Nothing Then Throw failure
+        Return answers
+    End Function
+
+    <Fact>
+    Public Sub MainOpensTheEditorWithItsToolWindowsAfterTheTrialMessage()
+        StoreTrialStart(Now.AddDays(-2))
+        Dim windows As New List(Of String)
+        Dim answers As ModalAnswerer = RunMain(DialogResult.No, Sub(frm, a)
+                                                                    Assert.True(frm.Visible AndAlso frm.toolBar.Visible)
+                                                                    Assert.Equal("&File", frm.Menu.MenuItems(0).Text)
+                                                                    For Each w As ActiproSoftware.DockableWindow.DWToolWindow In frm.DWM.ToolWindows
+                                                                        Assert.Same(frm, w.Child.FindForm())
+                                                                        windows.Add(w.Text & ":" & w.Child.GetType().Name)
+                                                                    Next
+                                                                End Sub)
+        Assert.Contains(answers.Seen, Function(s) s.StartsWith("Please Activate GDS: ") AndAlso s.Contains("only 28 days"))
+        Assert.Equal("Connect", answers.Seen.Last())
+        windows.Sort()
+        Assert.Equal({"Console:GplConsole", "Controller Resource:fileManager", "GPL Object Browser:ObjectBrowser",
+                      "GPL Output:GplOutput", "Project Manager:PreciseProject", "Robot Control:GplRobot", "Stack:GplStack",
+                      "Threads:GplThreading", "Virtual Pendant:GplWebPendant"}, windows)
+    End Sub
+
+    <Fact>
+    Public Sub AnExpiredTrialLeavesOnlyHelpToReachActivation()
+        StoreTrialStart(Now.AddDays(-31))
+        Dim answers As ModalAnswerer = RunMain(DialogResult.OK, Sub(frm, a)
+                                                                    Assert.Equal({"&Help"}, frm.Menu.MenuItems.Cast(Of MenuItem)().Where(Function(m) m.Enabled).Select(Function(m) m.Text))
+                                                                    Assert.False(frm.toolBar.Enabled)
+                                                                    Assert.All(frm.DWM.ToolWindows, Sub(w) Assert.Null(w.Child.FindForm()))
+                                                                End Sub)
+        Assert.Contains(answers.Seen, Function(s) s.Contains("not been activated within 30 days"))
+        Assert.DoesNotContain("Connect", answers.Seen)
+    End Sub
+End Class

@@ -1,0 +1,243 @@
+Imports System.IO
+Imports System.Reflection
+Imports PEdit
+Imports TcpGplEdit
+Imports Xunit
+
+' The controller's tool windows of the running editor, each opened from the View menu while connected to the stand-in
+' controller at 127.0.0.1 (set with File > Set IP Address).
+Public Class ToolWindowTests
+    Private Shared ReadOnly Disk As String = If(Environment.GetEnvironmentVariable("CONTROLLER_DISK"), "/tmp/controller-disk")
+    ' Lines: 3 Dim, 4 WriteLine, 5-7 a loop that runs until stopped.
+    Private Const Program As String = "Module Main" & vbCrLf & "    Public Sub Main" & vbCrLf & "        Dim count As Integer" & vbCrLf &
+        "        Console.WriteLine(""Hello "" & count)" & vbCrLf & "        Do" & vbCrLf & "            count = 6" & vbCrLf &
+        "        Loop" & vbCrLf & "    End Sub" & vbCrLf & "End Module" & vbCrLf
+
+    ' Starts the editor, connects it and loads the project named (made on the flash first) into the controller's
+    ' memory; takes the project away again at the end.
+    Private Shared Sub Connected(ByVal use As Action(Of pEdit, ModalAnswerer), Optional ByVal project As String = Nothing)
+        Try
+            Using c As New Net.Sockets.TcpClient("127.0.0.1", 1402)
+            End Using
+        Catch
+            Dim repo As String = AppDomain.CurrentDomain.BaseDirectory
+            While Not File.Exists(Path.Combine(repo, "GuidanceTools.slnx"))
+                repo = Path.GetDirectoryName(repo.TrimEnd("/"c))
+            End While
+            Process.Start("bash", Path.Combine(repo, "stubs/start-stand-ins.sh")).WaitForExit()
+        End Try
+        If project IsNot Nothing Then
+            Directory.CreateDirectory(Path.Combine(Disk, "flash/projects", project))
+            File.WriteAllText(Path.Combine(Disk, "flash/projects", project, "Project.gpr"), "ProjectBegin" & vbCrLf & "ProjectName=""" & project & """" & vbCrLf &
+                              "ProjectStart=""Main""" & vbCrLf & "ProjectSource=""Main.gpl""" & vbCrLf & "ProjectEnd" & vbCrLf)
+            File.WriteAllText(Path.Combine(Disk, "flash/projects", project, "Main.gpl"), Program)
+        End If
+        Dim ran As Boolean = False
+        Try
+            StartupTests.RunMain(DialogResult.No, Sub(frm, answers)
+                                                      answers.OnDialog = Sub(f)
+                                                                             f.Controls.Find("txtIPAddress", True)(0).Text = "127.0.0.1"
+                                                                             CType(f.Controls.Find("btnApply", True)(0), Button).PerformClick()
+                                                                         End Sub
+                                                      frm.fileSetIpMenuItem.PerformClick()
+                                                      answers.OnDialog = Sub(f) CType(f.Controls.Find("btnConnect", True)(0), Button).PerformClick()
+                                                      frm.fileConnectMenuItem.PerformClick()
+                                                      answers.OnDialog = Nothing
+                                                      If project IsNot Nothing Then GPLCOMM.SendCmd("Load \flash\projects\" & project)
+                                                      use(frm, answers)
+                                                      answers.Answer = DialogResult.No
+                                                      ran = True
+                                                  End Sub)
+            Assert.True(ran, "the editor's window did not start")
+        Finally
+            If project IsNot Nothing Then
+                Dim comm As New Communications
+                If comm.Connect("127.0.0.1", "1402") Then
+                    comm.SendCmd("Stop " & project)
+                    comm.UnloadProject(project)
+                    comm.DisConnect()
+                End If
+                For Each folder As String In {Path.Combine(Disk, "flash/projects", project), Path.Combine(Disk, "GPL", project)}
+                    If Directory.Exists(folder) Then Directory.Delete(folder, True)
+                Next
+            End If
+        End Try
+    End Sub
+
+    Private Shared Function Window(Of T As Control)(ByVal frm As pEdit, ByVal key As String) As T
+        Return CType(frm.DWM.ToolWindows.First(Function(w) w.Key = key).Child, T)
+    End Function
+
+    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, New Object() {e})
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 5)
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until done() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ' The one-based line of the current-line indicator in the active editor, 0 without one.
+    Private Shared Function DebugLine(ByVal frm As pEdit) As Integer
+        Dim lines = CType(frm.DWM.ActiveDocument.Child, GEdit).SyntaxEditor1.Document.Lines
+        For i As Integer = 0 To lines.Count - 1
+            If lines(i).Indicators.Contains("debug") Then Return i + 1
+        Next
+        Return 0
+    End Function
+
+    Private Shared Function Cells(ByVal item As ListViewItem) As String()
+        Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ThreadsListFollowsThreadEventsAndGotoOpensTheThreadsLine()
+        Connected(Sub(frm, answers)
+                      frm.toolThreadMenuItem.PerformClick()
+                      Dim threads As GplThreading = Window(Of GplThreading)(frm, "ControlThreads")
+                      Dim row = Function() threads.lvThreads.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.Text = "Twthreads")
+                      GPLCOMM.SendCmd("Start Twthreads -event")
+                      WaitFor(Function() row() IsNot Nothing AndAlso row().SubItems(1).Text = "Running")
+                      Assert.Equal(Color.LightGreen, row().BackColor)
+                      GPLCOMM.SendCmd("Break Twthreads")
+                      WaitFor(Function() row().SubItems(1).Text = "Paused")
+                      Dim paused As String() = Cells(row())
+                      Assert.Equal({"Twthreads", "Paused", "0, Success", "Twthreads", "Main.gpl"}, paused.Take(5))
+                      frm.DWM.ActiveDocument?.Close()
+                      row().Selected = True
+                      threads.gotoMenuItem.PerformClick()
+                      Assert.Equal("Main.gpl", frm.DWM.ActiveDocument.Text)
+                      Assert.Equal(CInt(paused(5)), DebugLine(frm))
+                  End Sub, "Twthreads")
+    End Sub
+
+    <Fact>
+    Public Sub StackShowsTheSelectedThreadsFramesAndGotoOpensTheFrameLine()
+        Connected(Sub(frm, answers)
+                      GPLCOMM.SendCmd("Start Twstack -break -event")
+                      WaitFor(Function() frm.cbThreads.Items.Contains("Twstack - Paused"))
+                      frm.cbThreads.SelectedItem = "Twstack - Paused"
+                      Raise(frm.cbThreads, "OnSelectionChangeCommitted", EventArgs.Empty)
+                      frm.toolStackMenuItem.PerformClick()
+                      Dim stack As GplStack = Window(Of GplStack)(frm, "ControlStack")
+                      Assert.Equal({"0", "Twstack", "Main", "2", "Main.gpl", "3", "16"}, Cells(stack.lvStack.Items(0)))
+                      frm.DWM.ActiveDocument?.Close()
+                      stack.lvStack.Items(0).Selected = True
+                      stack.gotoMenuItem.PerformClick()
+                      Assert.Equal("Main.gpl", frm.DWM.ActiveDocument.Text)
+                      Assert.Equal(3, DebugLine(frm))
+                  End Sub, "Twstack")
+    End Sub
+
+    <Fact>
+    Public Sub ConsoleSendsTheLineAtTheCaretAndShowsTheAnswerOrTheError()
+        Connected(Sub(frm, answers)
+                      frm.toolConsoleMenuItem.PerformClick()
+                      Dim box As RichTextBox = Window(Of GplConsole)(frm, "ControlConsole").reConsole
+                      box.Text = "memory"
+                      box.SelectionStart = box.TextLength
+                      Raise(box, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
+                      Assert.Matches("^memoryMemory\r?\nFree: .*MB, blocks: \d+\r?\nUsed: ", box.Text)
+                      box.AppendText(vbCrLf & "bogus")
+                      Raise(box, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
+                      Assert.Matches("\nbogus-201:\*Unknown command\*\r?\n$", box.Text)
+                      Assert.Empty(answers.Seen.Where(Function(s) s.StartsWith("Console Error")))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OutputShowsTheConnectMessagesAndTheControllersOutput()
+        Connected(Sub(frm, answers)
+                      frm.toolOutputMenuItem.PerformClick()
+                      Dim output As RichTextBox = Window(Of GplOutput)(frm, "ControlOutput").reOutput
+                      Assert.Matches("^Attempting to connect to controller: 127\.0\.0\.1\r?\nConnected", output.Text)
+                      GPLCOMM.SendCmd("Start Twoutput -event")
+                      WaitFor(Function() output.Text.Contains("Hello 0"))
+                      Assert.Contains("Hello 0", output.Text)
+                  End Sub, "Twoutput")
+    End Sub
+
+    <Fact>
+    Public Sub RobotPanelShowsAndSetsPowerSpeedHomeAndErrors()
+        Dim speed As New Communications.DataIDObj With {.objDataID = 601, .objDataUnit1 = -1}
+        Dim comm As New Communications
+        ' Power off and not homed, as after the controller's start.
+        If comm.Connect("127.0.0.1", "1402") Then
+            comm.SendCmd("PC(241,-1,0,0)=0")
+            comm.SendCmd("PC(2800,1,0,0)=0")
+            comm.DisConnect()
+        End If
+        Connected(Sub(frm, answers)
+                      frm.toolRobotControlMenuItem.PerformClick()
+                      Dim robot As GplRobot = Window(Of GplRobot)(frm, "ControlRobot")
+                      Assert.Equal("Off: switch on wait", robot.lblStatus.Text)
+                      Assert.Equal("Enable", robot.btnDisable.Text)
+                      robot.btnDisable.PerformClick()
+                      WaitFor(Function() robot.lblStatus.Text = "GPL ready")
+                      Assert.Equal(Color.Aqua, robot.lblStatus.BackColor)
+                      Assert.Equal("Disable", robot.btnDisable.Text)
+                      ' Homing changes no power state, so only the 5 s poll shows it.
+                      robot.btnHome.PerformClick()
+                      WaitFor(Function() robot.btnHome.BackColor = Color.LightGreen, 7)
+                      Assert.Equal(Color.LightGreen, robot.btnHome.BackColor)
+                      robot.tkSpeed.Value = 80
+                      Raise(robot.tkSpeed, "OnScroll", EventArgs.Empty)
+                      GPLCOMM.DataIdGet(speed)
+                      GPLCOMM.SendCmd("bogus")
+                      WaitFor(Function() robot.txtError.Text.Contains("-201,*Unknown command*"))
+                      Assert.StartsWith("-201,*Unknown command* ", robot.txtError.Text)
+                      robot.btnClear.PerformClick()
+                      Assert.Equal("", GPLCOMM.SendCmd("ErrorLog ,10").objData)
+                      robot.btnDisable.PerformClick()
+                      WaitFor(Function() robot.btnDisable.Text = "Enable")
+                      Assert.DoesNotContain(answers.Seen, Function(s) s.StartsWith("Error"))
+                  End Sub)
+        Assert.Equal("80", speed.objDataValue)
+        comm.Connect("127.0.0.1", "1402")
+        comm.SendCmd("PC(601,-1,0,0)=50")
+        comm.DisConnect()
+    End Sub
+
+    <Fact>
+    Public Sub RecordStoresTheRobotsPositionInTheSelectedLocation()
+        Connected(Sub(frm, answers)
+                      Dim edit As MethodInfo = GetType(pEdit).GetMethod("plFileEditEvent", BindingFlags.NonPublic Or BindingFlags.Instance)
+                      edit.Invoke(frm, {Path.Combine(Disk, "flash/projects/Twrecord/Places.gpo"), "", 1, False, New String() {}})
+                      Dim objects As GplMotionObjectEdit = CType(frm.DWM.ActiveDocument.Child, GplMotionObjectEdit)
+                      objects.tvObjects.SelectedNode = objects.tvObjects.Nodes(0)
+                      answers.OnDialog = Sub(f)
+                                             CType(f, dlgPrompt).txtPrompt.Text = "pick"
+                                             CType(f, dlgPrompt).btnOK.PerformClick()
+                                         End Sub
+                      objects.btnAdd.PerformClick()
+                      Dim place = CType(objects.PropertyGrid1.SelectedObject, GplMotionObjectEdit.MotionLocationDefinition)
+                      Assert.True(place IsNot Nothing, String.Join("|", answers.Seen))
+                      answers.Answer = DialogResult.Yes
+                      objects.btnRecord.PerformClick()
+                      Assert.Equal({400.0F, 0.0F, 300.0F, 0.0F, 90.0F, 180.0F}, {place.X, place.Y, place.Z, place.Yaw, place.Pitch, place.Roll})
+                      place.Type = GplMotionObjectEdit.LocationType.Angles
+                      objects.btnRecord.PerformClick()
+                      Assert.Equal({0.0F, 90.0F, 90.0F, 0.0F, 0.0F, 0.0F, 0.0F}, {place.Angle01, place.Angle02, place.Angle03, place.Angle04, place.Angle05, place.Angle06, place.X})
+                  End Sub, "Twrecord")
+    End Sub
+
+    <Fact>
+    Public Sub WebPagesOpenDocumentsSentToTheControllersPages()
+        Connected(Sub(frm, answers)
+                      Dim pages As New List(Of String)
+                      For Each item As MenuItem In {frm.WebLoginMenuItem, frm.WebOperatorMenuItem, frm.WebPendantMenuItem, frm.WebStartupMenuItem}
+                          item.PerformClick()
+                          Dim browser As WebBrowser = CType(frm.DWM.ActiveDocument.Child, WebBrowser)
+                          WaitFor(Function() frm.DWM.ActiveDocument.Key = browser.LocationURL)
+                          pages.Add(frm.DWM.ActiveDocument.Text)
+                      Next
+                      Assert.Equal({"127.0.0.1/index.asp", "127.0.0.1/ROMDISK/web/Opr/master/masterfs.html", "127.0.0.1/ROMDISK/web/Opr/jog/jogfs.html",
+                                    "127.0.0.1/ROMDISK/web/Sys/syssetup/setup/st_setup.asp"}, pages)
+                      frm.toolPendantMenuItem.PerformClick()
+                      Assert.Equal("http://127.0.0.1/Sys/cps/jog/jogfs.html", Window(Of GplWebPendant)(frm, "ControlPendant").LocationURL)
+                  End Sub)
+    End Sub
+End Class
