@@ -37,7 +37,7 @@ Namespace Scripting
         Private myWriter As StreamWriter
 
         Friend Sub New(ByVal Stream As Stream)
-            myWriter = New StreamWriter(Stream, System.Text.Encoding.Default)
+            myWriter = New StreamWriter(Stream)
         End Sub
 
         Public Sub Write(ByVal Text As String)

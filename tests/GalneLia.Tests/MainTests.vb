@@ -54,11 +54,13 @@ Public Class MainTests
         main.Menu.MenuItems(menu).MenuItems(item).PerformClick()
     End Sub
 
-    ' Types the file name into the open or save dialog and presses its Open or Save button.
+    ' Types the file name into the open or save dialog and presses its Open or Save button. Mono shows the
+    ' same dialog form again on the next ShowDialog, so its mark as answered is taken off.
     Private Sub FileDialogAnswers(ByVal fileName As String)
         answers.OnDialog = Sub(f As Form)
                                f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = fileName
                                f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                               f.Tag = Nothing
                            End Sub
     End Sub
 
@@ -110,6 +112,17 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub FileWithAnotherTitleIsRefused()
+        Dim other As String = Path.Combine(folder, "other.pdl")
+        File.WriteAllText(other, ".title ""Some Other File""" & vbLf & ".comment ""x""" & vbLf)
+        Start()
+        Load(other)
+        Assert.Contains(answers.Seen, Function(s) s.Contains("Invalid DataLogger file title string"))
+        Assert.Equal("No DataLogger file currently loaded", main.lblComment.Text)
+        Assert.False(main.Menu.MenuItems(0).MenuItems(1).Enabled)
+    End Sub
+
+    <Fact>
     Public Sub SaveAsWritesTheFileThatLoadsBack()
         Dim saved As String = Path.Combine(folder, "saved.pdl")
         File.Delete(saved)
@@ -117,7 +130,7 @@ Public Class MainTests
         Load(pdl)
         FileDialogAnswers(saved)
         Menu(0, 1)
-        Assert.Equal(File.ReadAllText(pdl) & ".End" & vbLf, File.ReadAllText(saved))
+        Assert.Equal(File.ReadAllBytes(pdl).Concat(Text.Encoding.ASCII.GetBytes(".End" & vbLf)), File.ReadAllBytes(saved))
         Load(saved)
         Assert.EndsWith(" - " & saved, main.Text)
         Assert.Equal({"Alpha", "Beta", "Gamma"}, Rows().Select(Function(r) RowText(r, "lblDataType")))
@@ -213,7 +226,7 @@ Public Class MainTests
         Start()
         Assert.Contains(answers.Seen, Function(s) s.Contains("You must activate the product to continue using it."))
         Assert.Contains("Product Activation *Not Activated* ", answers.Seen)
-        Assert.False(main.Graph.Enabled Or main.cmdAutoSize.Parent.Enabled Or main.Menu.MenuItems(0).Enabled)
+        Assert.False(main.Graph.Enabled Or main.cmdAutoSize.Enabled Or main.Menu.MenuItems(0).Enabled)
         Assert.True(main.Menu.MenuItems(1).Enabled)
     End Sub
 

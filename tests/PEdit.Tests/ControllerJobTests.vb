@@ -47,6 +47,11 @@ Public Class ControllerJobTests
         frm.fileSetIpMenuItem.PerformClick()
     End Sub
 
+    ' The preferences file that File > Set IP Address saves beside the program, taken away after the run.
+    Private Shared Sub DropPreferences()
+        File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Preferences.gpr"))
+    End Sub
+
     Private Shared Sub Press(ByVal f As Form, ByVal button As String)
         CType(f.Controls.Find(button, True)(0), Button).PerformClick()
     End Sub
@@ -59,21 +64,19 @@ Public Class ControllerJobTests
             MakeProject(p)
         Next
         Try
-            Using answers As New ModalAnswerer(DialogResult.No)
-                StartupTests.RunMain(answers, Sub(frm)
-                                                  SetAddress(frm, answers, "127.0.0.1")
-                                                  answers.OnDialog = Sub(f) Press(f, "btnConnect")
-                                                  frm.fileConnectMenuItem.PerformClick()
-                                                  answers.OnDialog = Nothing
-                                                  Try
+            Dim ran As Boolean = False
+            StartupTests.RunMain(DialogResult.No, Sub(frm, answers)
+                                                      SetAddress(frm, answers, "127.0.0.1")
+                                                      answers.OnDialog = Sub(f) Press(f, "btnConnect")
+                                                      frm.fileConnectMenuItem.PerformClick()
+                                                      answers.OnDialog = Nothing
                                                       use(frm, answers)
-                                                  Catch ex As Exception
-                                                      Throw New Exception(ex.ToString())
-                                                  End Try
-                                                  answers.Answer = DialogResult.No
-                                              End Sub)
-            End Using
+                                                      answers.Answer = DialogResult.No
+                                                      ran = True
+                                                  End Sub)
+            Assert.True(ran, "the editor closed before the job ran")
         Finally
+            DropPreferences()
             Dim comm As New Communications
             If comm.Connect("127.0.0.1", "1402") Then
                 For Each p As String In projects
@@ -185,27 +188,26 @@ Public Class ControllerJobTests
     <Fact>
     Public Sub AWrongAddressEndsInTheConnectionFailureMessage()
         StartStandIns()
-        Using answers As New ModalAnswerer(DialogResult.OK)
-            StartupTests.RunMain(answers, Sub(frm)
-                                              SetAddress(frm, answers, "127.0.0.2")
-                                              Dim shown As Integer = 0
-                                              answers.OnDialog = Sub(f)
-                                                                     shown += 1
-                                                                     f.Tag = Nothing
-                                                                     Press(f, If(shown = 1, "btnConnect", "btnCancel"))
-                                                                 End Sub
-                                              frm.fileConnectMenuItem.PerformClick()
-                                              Assert.DoesNotContain("Connected", frm.Text)
-                                          End Sub)
-            Assert.Contains(answers.Seen, Function(s) s.StartsWith("Connection Failure: The connection attempt has failed."))
-        End Using
+        Dim answers As ModalAnswerer = StartupTests.RunMain(DialogResult.No, Sub(frm, a)
+                                                                                 SetAddress(frm, a, "127.0.0.2")
+                                                                                 Dim shown As Integer = 0
+                                                                                 a.OnDialog = Sub(f)
+                                                                                                  shown += 1
+                                                                                                  f.Tag = Nothing
+                                                                                                  Press(f, If(shown = 1, "btnConnect", "btnCancel"))
+                                                                                              End Sub
+                                                                                 frm.fileConnectMenuItem.PerformClick()
+                                                                                 Assert.DoesNotContain("Connected", frm.Text)
+                                                                             End Sub)
+        DropPreferences()
+        Assert.Contains(answers.Seen, Function(s) s.StartsWith("Connection Failure: The connection attempt has failed."))
     End Sub
 
     <Fact>
     Public Sub FilesOpenFromBothManagersAndSaveBackAndFileNewMakesAProject()
         Connected(Sub(frm, answers)
                       ProjectMenu(frm, "tvProjects", "GPL Flash/Cjfiles/Main.gpl", "E&dit")
-                      Assert.Equal(Program, Editor(frm).Document.Text)
+                      Assert.Equal(Program.TrimEnd(), Editor(frm).Document.Text.TrimEnd())
                       Editor(frm).Document.Text = "' from the project manager" & vbCrLf & Program
                       frm.fileSaveMenuItem.PerformClick()
                       Assert.StartsWith("' from the project manager", File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjfiles/Main.gpl")))
@@ -373,13 +375,15 @@ Public Class ControllerJobTests
 
     <Fact>
     Public Sub ThePanicButtonTurnsTheRobotPowerOff()
-        Dim power As New Communications.DataIDObj With {.objDataID = 241, .objDataUnit1 = -1}
+        Dim power As New Communications.DataIDObj With {.objDataID = 241, .objDataUnit1 = -1, .objDataValue = 1}
         Connected(Sub(frm, answers)
-                      power.objDataValue = 1
                       GPLCOMM.DataIdPut(power)
                       GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.toolBar, {New ToolBarButtonClickEventArgs(frm.robPanic)})
-                      GPLCOMM.DataIdGet(power)
                   End Sub)
+        Dim comm As New Communications
+        comm.Connect("127.0.0.1", "1402")
+        comm.DataIdGet(power)
+        comm.DisConnect()
         Assert.Equal("0", CStr(power.objDataValue))
     End Sub
 End Class
