@@ -54,13 +54,11 @@ Public Class MainTests
         main.Menu.MenuItems(menu).MenuItems(item).PerformClick()
     End Sub
 
-    ' Types the file name into the open or save dialog and presses its Open or Save button. Mono shows the
-    ' same dialog form again on the next ShowDialog, so its mark as answered is taken off.
+    ' Types the file name into the open or save dialog and presses its Open or Save button.
     Private Sub FileDialogAnswers(ByVal fileName As String)
         answers.OnDialog = Sub(f As Form)
                                f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = fileName
                                f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
-                               f.Tag = Nothing
                            End Sub
     End Sub
 

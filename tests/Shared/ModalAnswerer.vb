@@ -13,6 +13,8 @@ Public Class ModalAnswerer
     Public Answer As DialogResult
     Public OnDialog As Action(Of Form)
     Private WithEvents Tick As New Timer With {.Interval = 50}
+    ' The dialogs answered and still showing; Mono shows the same dialog form again on a later ShowDialog.
+    Private ReadOnly Answered As New HashSet(Of Form)
 
     Public Sub New(Optional ByVal answer As DialogResult = DialogResult.OK)
         Me.Answer = answer
@@ -20,9 +22,9 @@ Public Class ModalAnswerer
     End Sub
 
     Private Sub Tick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tick.Tick
+        Answered.RemoveWhere(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal OrElse f.Tag Is Me Then Continue For
-            f.Tag = Me
+            If Not f.Modal OrElse Not f.Visible OrElse Not Answered.Add(f) Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Seen.Add(f.Text & ": " & CStr(text?.GetValue(f)))
