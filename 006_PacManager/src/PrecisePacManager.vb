@@ -949,6 +949,7 @@ Public Class PrecisePacManager
                 If selTag Is Nothing Then Exit Sub
                 If selTag.ResourceType = Resource.PClocal Then copyConfigFromPC(selTag) Else copyConfigFromFlash(selTag)
             Case AppAction.FileSetProjectPath
+                FolderBrowserDialog1.Description = "Select new project path"
                 FolderBrowserDialog1.SelectedPath = PCProjectPath
                 If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
                     PCProjectPath = FolderBrowserDialog1.SelectedPath
@@ -957,7 +958,8 @@ Public Class PrecisePacManager
                 End If
             Case AppAction.FileNewConfiguration
                 ' The new set takes its name, robots and axes from the selected configuration.
-                If selTag Is Nothing Then Exit Sub
+                If selTag Is Nothing OrElse selTag.Controller.controllerPAC.DataIDs.Count = 0 Then Exit Sub
+                selNode.Expand()
                 Dim config As New ConfigDef(selTag.Controller.RobotPacArray.Count)
                 config.ControllerName = selTag.Controller.ControllerName
                 For Each RobDef As RobotDef In selTag.Controller.RobotPacArray

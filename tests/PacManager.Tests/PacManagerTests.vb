@@ -20,6 +20,8 @@ Public Class PacManagerTests
     Private Selected As Object
     Private History(5) As String
     Private Disconnected As Boolean
+    ' Every dialog is answered, so an unexpected error box fails the test instead of hanging it.
+    Private ReadOnly Answers As New ModalAnswerer(DialogResult.No)
 
     Public Sub New()
         If Directory.Exists(Work) Then Directory.Delete(Work, True)
@@ -37,7 +39,9 @@ Public Class PacManagerTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Pac.GPLDeactivate()
         Host.Dispose()
+        Answers.Dispose()
         If Comm IsNot Nothing Then Comm.DisConnect() : Ftp.QuitImmediately()
     End Sub
 
@@ -54,7 +58,7 @@ Public Class PacManagerTests
         Dim templates As String = Path.Combine(AppContext.BaseDirectory, "Library", "DefaultConfig")
         Directory.CreateDirectory(folder)
         For Each f As String In Directory.GetFiles(templates)
-            Dim text As String = File.ReadAllText(f).Replace("= ""Controller""", "= """ & name & """").Replace("= 0, 0, 0, 0", "= 1, 0, 0, 0")
+            Dim text As String = File.ReadAllText(f).Replace("= ""Controller""", "= """ & name & """").Replace("""Robot types"" = 0", """Robot types"" = 1")
             text = text.Replace("""Number of axes"" = 1", """Number of axes"" = 3").Replace("= ""Robot""", "= ""Arm""")
             File.WriteAllText(Path.Combine(folder, Path.GetFileName(f)), text)
         Next
@@ -154,8 +158,8 @@ Public Class PacManagerTests
         GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
     End Sub
 
-    ' Fills in a file or folder dialog once its folder view has settled (closing Mono's file dialog
-    ' while it still draws icons deadlocks).
+    ' Pumps messages for a second: a file dialog's folder view settles (closing Mono's file dialog while
+    ' it still draws icons deadlocks), and the answerer sees a dialog closed before it opens again.
     Private Shared Sub Settle()
         Dim until As Date = Now.AddSeconds(1)
         Do While Now < until
@@ -170,14 +174,16 @@ Public Class PacManagerTests
         Find(Of Button)(dialog).First(Function(b) b.Text = button).PerformClick()
     End Sub
 
-    ' Picks a subfolder of the folder the dialog opened on, or that folder itself for "".
-    Private Sub ChooseFolder(ByVal dialog As Form, ByVal subFolder As String)
+    ' Walks Mono's folder tree (Desktop, My Computer, the disk, ...) down to the folder and picks it.
+    Private Sub ChooseFolder(ByVal dialog As Form, ByVal folder As String)
         Settle()
         Dim tv As TreeView = Find(Of TreeView)(dialog)(0)
-        If subFolder <> "" Then
-            tv.SelectedNode.Expand()
-            tv.SelectedNode = tv.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = subFolder)
-        End If
+        Dim node As TreeNode = tv.Nodes(0)
+        Do Until CStr(node.Tag) = folder
+            node.Expand()
+            node = node.Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "MyComputer://" OrElse (folder & "/").StartsWith(CStr(n.Tag).TrimEnd("/"c) & "/"))
+        Loop
+        tv.SelectedNode = node
         Find(Of Button)(dialog).First(Function(b) b.Text = "OK").PerformClick()
     End Sub
 
@@ -242,16 +248,24 @@ Public Class PacManagerTests
         config.nAxes = {5, 1}
         config.AxisMask = {31, 1}
         config.robotName = {"Left", "Right"}
-        config.motorImportPath(0, 4) = Path.Combine(AppDir, "Library", "MotorDefinitions", "Servo400W.mdef")
+        config.motorImportPath(0, 3) = Path.Combine(AppDir, "Library", "MotorDefinitions", "Servo400W.mdef")
         Pac.GPLBuildConfiguration(config)
         Dim flash As String = Path.Combine(Disk, "flash", "config")
         Assert.Contains("""Robot types"" = 1,2, 0, 0", File.ReadAllText(Path.Combine(flash, "controller.pac")))
         Dim robot1 As String = File.ReadAllText(Path.Combine(flash, "robot01.pac"))
-        Assert.Contains("""Axis name"" = ""ServoMotor 1"",""ServoMotor 2"",""ServoMotor 3"",""ServoMotor 4"",""Servo400W""", robot1)
-        Assert.Contains("""Commutation method"" = 0,0,0,0,2", robot1)
+        Assert.Contains("""Axis name"" = ""ServoMotor 1"",""ServoMotor 2"",""ServoMotor 3"",""Servo400W"",""ServoMotor 5""", robot1)
+        Assert.Contains("""Commutation method"" = 0, 0, 0,2, 0", robot1)
         Assert.Contains("""Amplifier channel number"" = 6,", File.ReadAllText(Path.Combine(flash, "robot02.pac")))
         Assert.True(File.Exists(Path.Combine(flash, "calib02.pac")))
         Assert.Equal("New cell", Tree("tvFlashConfig").Nodes(0).Text)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) TypeOf f Is dlgStatus AndAlso f.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ABrokenTemplateEndsTheBuildWithItsStatusDialogClosed()
+        Connect()
+        File.WriteAllText(Path.Combine(AppDir, "Library", "DefaultConfig", "controller.pac"), "no markers")
+        Pac.GPLBuildConfiguration(New ConfigDef(1))
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) TypeOf f Is dlgStatus AndAlso f.Visible)
     End Sub
 
@@ -260,10 +274,9 @@ Public Class PacManagerTests
         Connect()
         Directory.CreateDirectory(Path.Combine(PcDir, "Backup"))
         Dim root As TreeNode = Tree("tvPcConfig").Nodes(0)
-        Using answers As New ModalAnswerer(DialogResult.Yes)
-            answers.OnDialog = Sub(f) ChooseFolder(f, "Backup")
-            Drop(Tree("tvFlashConfig").Nodes(0), Tree("tvPcConfig"), root.Bounds.Location)
-        End Using
+        Answers.Answer = DialogResult.Yes
+        Answers.OnDialog = Sub(f) ChooseFolder(f, Path.Combine(PcDir, "Backup"))
+        Drop(Tree("tvFlashConfig").Nodes(0), Tree("tvPcConfig"), root.Bounds.Location)
         Assert.Contains("""Network system name"" = ""Flash cell""", File.ReadAllText(Path.Combine(PcDir, "Backup", "controller.pac")))
         Assert.Contains("Backup: Flash cell", root.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
     End Sub
@@ -272,10 +285,9 @@ Public Class PacManagerTests
     Public Sub RestoresAPcSetToTheController()
         Connect()
         Dim cfg As TreeNode = Expand(Tree("tvPcConfig"), "Cfg1: PC cell")
-        Using answers As New ModalAnswerer(DialogResult.Yes)
-            Drop(cfg, Tree("tvFlashConfig"), New Point(5, Tree("tvFlashConfig").Height - 5))
-            Assert.Contains(answers.Seen, Function(s) s.StartsWith("Disconnect?"))
-        End Using
+        Answers.Answer = DialogResult.Yes
+        Drop(cfg, Tree("tvFlashConfig"), New Point(5, Tree("tvFlashConfig").Height - 5))
+        Assert.Contains(Answers.Seen, Function(s) s.StartsWith("Disconnect?"))
         Assert.Contains("""Network system name"" = ""PC cell""", File.ReadAllText(Path.Combine(Disk, "flash", "config", "controller.pac")))
         Assert.True(Disconnected)
         Assert.Equal("PC cell", Tree("tvFlashConfig").Nodes(0).Text)
@@ -294,17 +306,15 @@ Public Class PacManagerTests
     Public Sub ExportsAMotorThatTheLibraryThenLists()
         Activate()
         Pick(Expand(Tree("tvPcConfig"), "Cfg1: PC cell", "Robot1: Arm").Nodes(0))
-        Using answers As New ModalAnswerer()
-            answers.OnDialog = Sub(f)
-                                   If TypeOf f Is dlgInputDesc Then
-                                       Find(Of TextBox)(f)(0).Text = "Bench motor"
-                                       Find(Of Button)(f)(0).PerformClick()
-                                   Else
-                                       ChooseFile(f, Path.Combine(AppDir, "Library", "MotorDefinitions", "Bench.mdef"), "Save")
-                                   End If
-                               End Sub
-            ClickMenu("Export Motor Definition")
-        End Using
+        Answers.OnDialog = Sub(f)
+                               If TypeOf f Is dlgInputDesc Then
+                                   Find(Of TextBox)(f)(0).Text = "Bench motor"
+                                   Find(Of Button)(f)(0).PerformClick()
+                               Else
+                                   ChooseFile(f, Path.Combine(AppDir, "Library", "MotorDefinitions", "Bench.mdef"), "Save")
+                               End If
+                           End Sub
+        ClickMenu("Export Motor Definition")
         Dim motors(), paths(), descs() As String
         Pac.GPLGetMotorList(motors, paths, descs)
         Assert.Equal({"Axis 1: Bench motor", "Servo200W: 200 W servo motor with incremental encoder", "Servo400W: 400 W servo motor with absolute encoder"},
@@ -315,10 +325,8 @@ Public Class PacManagerTests
     Public Sub ImportsALibraryMotorIntoARobot()
         Activate()
         Pick(Expand(Tree("tvPcConfig"), "Cfg1: PC cell", "Robot1: Arm").Nodes(1))
-        Using answers As New ModalAnswerer()
-            answers.OnDialog = Sub(f) ChooseFile(f, Path.Combine(AppDir, "Library", "MotorDefinitions", "Servo200W.mdef"), "Open")
-            ClickMenu("Import Motor Definition")
-        End Using
+        Answers.OnDialog = Sub(f) ChooseFile(f, Path.Combine(AppDir, "Library", "MotorDefinitions", "Servo200W.mdef"), "Open")
+        ClickMenu("Import Motor Definition")
         Assert.Equal("Servo200W", CType(Selected, MotorDef).MotorName)
         ClickTool("FileSaveConfiguration")
         Dim robot As String = File.ReadAllText(Path.Combine(PcDir, "Cfg1", "robot01.pac"))
@@ -330,9 +338,8 @@ Public Class PacManagerTests
     Public Sub RemovesAPcConfiguration()
         Activate()
         Pick(Expand(Tree("tvPcConfig"), "Cfg1: PC cell"))
-        Using answers As New ModalAnswerer(DialogResult.Yes)
-            ClickTool("FileRemove")
-        End Using
+        Answers.Answer = DialogResult.Yes
+        ClickTool("FileRemove")
         Assert.False(Directory.Exists(Path.Combine(PcDir, "Cfg1")))
         Assert.Empty(Expand(Tree("tvPcConfig")).Nodes)
     End Sub
@@ -341,11 +348,10 @@ Public Class PacManagerTests
     Public Sub SetsAndRecallsTheLibraryPath()
         Directory.CreateDirectory(Path.Combine(PcDir, "Other"))
         Activate()
-        For Each folder As String In {"", "Other"}
-            Using answers As New ModalAnswerer()
-                answers.OnDialog = Sub(f) ChooseFolder(f, folder)
-                ClickMenu("Set PC Library Path")
-            End Using
+        For Each folder As String In {PcDir, Path.Combine(PcDir, "Other")}
+            Answers.OnDialog = Sub(f) ChooseFolder(f, folder)
+            ClickMenu("Set PC Library Path")
+            Settle()
         Next
         Assert.Equal({Path.Combine(PcDir, "Other"), PcDir}, History.Take(2))
         Assert.Empty(Expand(Tree("tvPcConfig")).Nodes)

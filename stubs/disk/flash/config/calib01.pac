@@ -1,0 +1,7 @@
+' Default calib01 configuration
+
+Begin: 1.0
+
+End:
+
+' End of file

@@ -1,0 +1,7 @@
+' Default diomotion01 configuration
+
+Begin: 1.0
+
+End:
+
+' End of file
