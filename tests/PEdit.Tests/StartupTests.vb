@@ -22,18 +22,30 @@ Public Class StartupTests
     ' check and the connect prompt) is over, hands the window and the answers to use, then closes the
     ' window, which ends Main. Returns the answers, whose Seen lists the dialogs of the whole run.
     Friend Shared Function RunMain(ByVal answer As DialogResult, ByVal use As Action(Of pEdit, ModalAnswerer)) As ModalAnswerer
-        ' The program reads its data files from the working folder, as when started in its own folder.
+        ' The program reads its data files from the working folder, as when started in its own folder;
+        ' each run starts as a fresh install, without the preferences and layout a run before saved.
         Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        File.Delete("Preferences.gpr")
+        File.Delete(Path.Combine("layouts", "last.lyt"))
         Dim answers As ModalAnswerer = Nothing
         Dim failure As Exception = Nothing
         Dim main As New Thread(Sub()
                                    Dim frm As pEdit = Nothing
                                    Dim started As Boolean = False
+                                   ' A fresh process's modules (Globals, the parts' module state): a run before this one in
+                                   ' the test process leaves its documents, activation and connection there.
+                                   Dim program As Reflection.Assembly = GetType(pEdit).Assembly
+                                   For Each part As Reflection.Assembly In program.GetReferencedAssemblies().Select(Function(n) Reflection.Assembly.Load(n)).Where(Function(a) Not a.GlobalAssemblyCache).Concat({program})
+                                       For Each m As Type In part.GetTypes().Where(Function(t) t.IsDefined(GetType(CompilerServices.StandardModuleAttribute), False))
+                                           m.TypeInitializer?.Invoke(Nothing, Nothing)
+                                       Next
+                                   Next
+                                   Dim before As List(Of pEdit) = Application.OpenForms.OfType(Of pEdit)().ToList()
                                    answers = New ModalAnswerer(answer)
                                    Using look As New System.Windows.Forms.Timer With {.Interval = 100}
                                        AddHandler look.Tick, Sub()
                                                                  If frm Is Nothing Then
-                                                                     frm = Application.OpenForms.OfType(Of pEdit)().FirstOrDefault()
+                                                                     frm = Application.OpenForms.OfType(Of pEdit)().FirstOrDefault(Function(f) Not before.Contains(f))
                                                                      ' Runs after the window's own splash timer handler, which does the start.
                                                                      If frm IsNot Nothing Then AddHandler frm.TimerSplash.Tick, Sub() started = True
                                                                  End If
@@ -47,14 +59,18 @@ Public Class StartupTests
                                                                  frm.Close()
                                                              End Sub
                                        look.Start()
-                                       Startup.Main()
+                                       Try
+                                           Startup.Main()
+                                       Catch ex As Exception
+                                           failure = ex
+                                       End Try
                                    End Using
                                    answers.Dispose()
                                End Sub)
         main.SetApartmentState(ApartmentState.STA)
         main.Start()
         main.Join()
-        If failure IsNot Nothing Then Throw failure
+        If failure IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
         Return answers
     End Function
 
