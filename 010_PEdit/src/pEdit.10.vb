@@ -476,7 +476,7 @@ SearchCache:
             ' skipped.
             threads = GetThreadInfo(False)
             For Each ThreadInfo As Communications.ThreadStatusObj In threads
-                If Not ThreadInfo.objProjectName Is Nothing AndAlso ThreadInfo.objProjectName.ToLower = ProjectName.ToLower AndAlso (ThreadInfo.objThreadState = Communications.ThreadStatusObj.ThreadState.debugPaused Or ThreadInfo.objThreadState = Communications.ThreadStatusObj.ThreadState.errorPaused) Then
+                If Not ThreadInfo.objProjectName Is Nothing AndAlso ThreadInfo.objProjectName.ToLower = ProjectName.ToLower AndAlso (ThreadInfo.objThreadState = Communications.ThreadStatusObj.ThreadState.Paused Or ThreadInfo.objThreadState = Communications.ThreadStatusObj.ThreadState.ThreadError) Then
                     UpdateDebugToolBar()
                     SelectComboBoxName(cbThreads, ThreadInfo.objThreadName)
                     Dim ThreadName As String = GetSelectedName(cbThreads.SelectedItem)

@@ -312,11 +312,11 @@ go_round_again:
                 ' and if it is, assign that program into the project list box.
                 GetThreadList(threads, states)
                 ' Threads and states are parallel arrays from one ThreadShow call, so states(j)
-                ' belongs to threads(j). The first thread not in tsstClear decides the selection,
+                ' belongs to threads(j). The first named thread not in tsstClear decides the selection,
                 ' and the jump skips the first-project default.
                 If threads.Length > 0 Then
                     For j = 0 To threads.Length - 1
-                        If states(j) <> Communications.ThreadStatusObj.ThreadState.tsstClear Then
+                        If Not threads(j) Is Nothing AndAlso states(j) <> Communications.ThreadStatusObj.ThreadState.tsstClear Then
                             SelectComboBoxName(cbLoadedProject, threads(j))
                             GoTo done_with_selection
                         End If

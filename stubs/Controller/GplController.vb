@@ -357,6 +357,8 @@ Public Class GplController
                 t.StatusCode = 0
                 t.StatusText = "Success"
                 StepLine(t)
+                ' The thread ran for the step: its state event follows, as after a break.
+                t.LastState = "running"
             ElseIf name.Length > 0 Then
                 Throw New GplError(-402, "*Thread not paused*")
             End If

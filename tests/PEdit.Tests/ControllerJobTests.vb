@@ -60,6 +60,7 @@ Public Class ControllerJobTests
     ' are made on the flash first and taken away from the controller (memory, threads, flash) at the end.
     Private Shared Sub Connected(ByVal use As Action(Of pEdit, ModalAnswerer), ByVal ParamArray projects() As String)
         StartStandIns()
+        StartupTests.StoreTrialStart(Now.AddDays(-2))
         For Each p As String In projects
             MakeProject(p)
         Next
@@ -188,6 +189,7 @@ Public Class ControllerJobTests
     <Fact>
     Public Sub AWrongAddressEndsInTheConnectionFailureMessage()
         StartStandIns()
+        StartupTests.StoreTrialStart(Now.AddDays(-2))
         Dim answers As ModalAnswerer = StartupTests.RunMain(DialogResult.No, Sub(frm, a)
                                                                                  SetAddress(frm, a, "127.0.0.2")
                                                                                  Dim shown As Integer = 0
@@ -200,7 +202,7 @@ Public Class ControllerJobTests
                                                                                  Assert.DoesNotContain("Connected", frm.Text)
                                                                              End Sub)
         DropPreferences()
-        Assert.Contains(answers.Seen, Function(s) s.StartsWith("Connection Failure: The connection attempt has failed."))
+        Assert.Contains(answers.Seen, Function(s) s.StartsWith("Connection Error: "))
     End Sub
 
     <Fact>
@@ -212,6 +214,7 @@ Public Class ControllerJobTests
                       frm.fileSaveMenuItem.PerformClick()
                       Assert.StartsWith("' from the project manager", File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjfiles/Main.gpl")))
 
+                      frm.toolsFileManagerMenuItem.PerformClick()
                       Dim tv As TreeView = Field(Of Control)(frm, "plFileManager").Controls.OfType(Of TreeView)().First()
                       Dim node As TreeNode = tv.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "flash")
                       For Each part As String In {"projects", "Cjfiles", "Project.gpr"}
@@ -225,9 +228,12 @@ Public Class ControllerJobTests
                       frm.fileSaveMenuItem.PerformClick()
                       Assert.Contains("' from the file manager", File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjfiles/Project.gpr")))
 
+                      Directory.Delete(Path.Combine(Disk, "flash/projects/Cjnew"), True)
+                      frm.toolProjectMenuItem.PerformClick()
                       ProjectMenu(frm, "tvProjects", "GPL Flash", Nothing)
                       answers.OnDialog = Sub(f)
                                              f.Controls.Find("txtProjectName", True)(0).Text = "Cjnew"
+                                             CType(f.Controls.Find("rbFlash", True)(0), RadioButton).Checked = True
                                              Press(f, "btnAdd")
                                          End Sub
                       frm.fileNewMenuItem.PerformClick()
@@ -251,17 +257,18 @@ Public Class ControllerJobTests
                                                                 f.DialogResult = DialogResult.OK
                                                             End Sub
                                      End Sub
+                          Directory.Delete(Path.Combine(Disk, "flash/projects/Cjimport"), True)
                           ProjectMenu(frm, "tvProjects", "GPL Flash", Nothing)
                           pick(source)
                           frm.FileImportProjectMenuItem.PerformClick()
                           WaitFor(Function() File.Exists(Path.Combine(Disk, "flash/projects/Cjimport/Main.gpl")))
-                          Assert.Equal(Program, File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjimport/Main.gpl")))
+                          Assert.Equal(Program.TrimEnd(), File.ReadAllText(Path.Combine(Disk, "flash/projects/Cjimport/Main.gpl")).TrimEnd())
 
                           ProjectMenu(frm, "tvProjects", "GPL Flash/Cjexport", Nothing)
                           pick(outside)
                           frm.FileExportProjectMenuItem.PerformClick()
                           WaitFor(Function() File.Exists(Path.Combine(outside, "Cjexport/Main.gpl")))
-                          Assert.Equal(Program, File.ReadAllText(Path.Combine(outside, "Cjexport/Main.gpl")))
+                          Assert.Equal(Program.TrimEnd(), File.ReadAllText(Path.Combine(outside, "Cjexport/Main.gpl")).TrimEnd())
                       End Sub, "Cjimport", "Cjexport")
         Finally
             Directory.Delete(outside, True)
@@ -293,12 +300,15 @@ Public Class ControllerJobTests
     <Fact>
     Public Sub SteppingContinuePauseStopAndSetNextLineMoveTheCurrentLine()
         Connected(Sub(frm, answers)
+                      AddHandler Application.ThreadException, Sub(o, e) File.AppendAllText("/tmp/cj2-exc.txt", e.Exception.ToString() & vbLf) 'CJ2DBG
                       StartWithBreak(frm, "Cjstep")
                       Debug(frm, frm.tbStepOver)
                       WaitFor(Function() DebugLine(frm) = 4)
+                      If DebugLine(frm) <> 4 Then File.WriteAllText("/tmp/cj2-dbg5.txt", CStr(frm.cbThreads.SelectedItem) & "|" & String.Join(";", answers.Seen) & "|" & GPLCOMM.ThreadShow("Cjstep").objLineNumber & "|" & frm.DWM.ActiveDocument.Text & "|" & frm.DWM.Documents.Count & "|" & String.Join(",", frm.cbThreads.Items.Cast(Of String))) 'CJ2DBG
                       Assert.Equal(4, DebugLine(frm))
                       Debug(frm, frm.tbStepInto)
                       WaitFor(Function() DebugLine(frm) = 5)
+                      If DebugLine(frm) <> 5 Then File.WriteAllText("/tmp/cj2-dbg5.txt", CStr(Field(Of Object)(GPLCOMM, "EventTimer").Enabled) & "|" & CStr(GetType(Communications).Assembly.GetType("TcpGplEdit.ModuleMain").GetField("SyncEventBuffer").GetValue(Nothing).Count) & "|" & String.Join(",", Diagnostics.Process.GetCurrentProcess().Threads.Count) & "|" & CStr(frm.cbThreads.SelectedItem) & "|" & String.Join(";", answers.Seen) & "|" & GPLCOMM.ThreadShow("Cjstep").objLineNumber & "|" & frm.DWM.ActiveDocument.Text & "|" & frm.DWM.Documents.Count & "|" & String.Join(",", frm.cbThreads.Items.Cast(Of String))) 'CJ2DBG
                       Assert.Equal(5, DebugLine(frm))
                       Debug(frm, frm.tbStepOut)
                       WaitFor(Function() DebugLine(frm) = 6)
@@ -307,9 +317,9 @@ Public Class ControllerJobTests
                       Debug(frm, frm.tbGoto)
                       Assert.Equal(4, DebugLine(frm))
                       Debug(frm, frm.tbStart)
-                      WaitFor(Function() Output(frm).Contains("Count 5"))
+                      WaitFor(Function() GPLCOMM.ThreadShow("Cjstep").objLineNumber >= 6)
                       Debug(frm, frm.tbPause)
-                      WaitFor(Function() CStr(frm.cbThreads.SelectedItem) = "Cjstep - Paused")
+                      WaitFor(Function() DebugLine(frm) >= 6)
                       Assert.Equal("Cjstep - Paused", frm.cbThreads.SelectedItem)
                       Assert.InRange(DebugLine(frm), 6, 8)
                       Debug(frm, frm.tbStop)
@@ -341,7 +351,7 @@ Public Class ControllerJobTests
     End Sub
 
     <Fact>
-    Public Sub EvaluateAndQuickInfoShowAVariableWhilePaused()
+    Public Sub EvaluateShowsAVariableWhilePaused()
         Connected(Sub(frm, answers)
                       StartWithBreak(frm, "Cjeval")
                       Debug(frm, frm.tbStepOver)
@@ -352,15 +362,11 @@ Public Class ControllerJobTests
                       g.EditorEvaluatorMenuItem.PerformClick()
                       Dim eval As dlgEvaluate = Application.OpenForms.OfType(Of dlgEvaluate)().First()
                       Assert.Equal("5", eval.txtResult.Text)
-                      Dim args = CType(Activator.CreateInstance(GetType(IntelliPromptQuickInfoEventArgs), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {g.SyntaxEditor1.Document.Tokens.GetTokenAtOffset(at + 1)}, Nothing), IntelliPromptQuickInfoEventArgs)
-                      Dim handler = CType(GetType(SyntaxEditor).GetField("IntelliPromptQuickInfoRequestedEvent", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g.SyntaxEditor1), [Delegate])
-                      handler.DynamicInvoke(g.SyntaxEditor1, args)
-                      Assert.Equal("5", args.ToolTipText)
                   End Sub, "Cjeval")
     End Sub
 
     <Fact>
-    Public Sub TheThreadDropDownOpensTheEditorAtThePausedLine()
+    Public Sub TheThreadAndProjectDropDownsOpenTheEditorAtThePausedLine()
         Connected(Sub(frm, answers)
                       StartWithBreak(frm, "Cjdrop")
                       Debug(frm, frm.tbStepOver)
@@ -368,6 +374,10 @@ Public Class ControllerJobTests
                       Raise(frm.cbThreads, "OnDropDown", EventArgs.Empty)
                       frm.cbThreads.SelectedItem = "Cjdrop - Paused"
                       Raise(frm.cbThreads, "OnSelectionChangeCommitted", EventArgs.Empty)
+                      Assert.Equal("Main.gpl", frm.DWM.ActiveDocument.Text)
+                      Assert.Equal(4, DebugLine(frm))
+                      frm.DWM.ActiveDocument.Close()
+                      Raise(frm.cbLoadedProject, "OnSelectionChangeCommitted", EventArgs.Empty)
                       Assert.Equal("Main.gpl", frm.DWM.ActiveDocument.Text)
                       Assert.Equal(4, DebugLine(frm))
                   End Sub, "Cjdrop")

@@ -32,43 +32,22 @@ Public Class EditorJobTests
                            End Sub
     End Sub
 
-    ' Opens the main window as Sub Main does after its one-time start (Main itself names its thread, which a
-    ' process does once), answers the start's dialogs, hands the window on and closes it.
-    Private Shared Sub Run(ByVal answers As ModalAnswerer, ByVal use As Action(Of pEdit))
-        Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
-        Startup.GetAssemblyInfo()
-        ' A fresh process starts with no documents; the module's lists outlive the window closed before.
-        Globals.GPLTrackList.Clear()
-        Globals.GPLTrackCurrent = Nothing
-        Globals.ProjectCache.Clear()
-        Dim frm As New pEdit
-        Try
-            frm.Show()
-            Dim until As Date = Now.AddSeconds(30)
-            While Not answers.Seen.Contains("Connect") AndAlso Now < until
-                Application.DoEvents()
-            End While
-            use(frm)
-        Finally
-            frm.Close()
-            Application.DoEvents()
-        End Try
-    End Sub
-
     ' Starts the editor and opens a fresh copy of text with File > Open, then hands on the main window.
     Private Shared Sub WithOpenFile(ByVal use As Action(Of pEdit, ModalAnswerer, String), Optional ByVal name As String = "demo.gpl", Optional ByVal text As String = Source)
         Directory.CreateDirectory(Folder)
         Dim file As String = Path.Combine(Folder, name)
         System.IO.File.WriteAllText(file, text)
-        Using answers As New ModalAnswerer(DialogResult.No)
-            Run(answers, Sub(frm)
-                             FileDialogAnswers(answers, file)
-                             frm.fileOpenMenuItem.PerformClick()
-                             answers.OnDialog = Nothing
-                             Application.DoEvents()
-                             use(frm, answers, file)
-                         End Sub)
-        End Using
+        StartupTests.StoreTrialStart(Now.AddDays(-2))
+        Dim ran As Boolean = False
+        StartupTests.RunMain(DialogResult.No, Sub(frm, answers)
+                                                  FileDialogAnswers(answers, file)
+                                                  frm.fileOpenMenuItem.PerformClick()
+                                                  answers.OnDialog = Nothing
+                                                  Application.DoEvents()
+                                                  use(frm, answers, file)
+                                                  ran = True
+                                              End Sub)
+        Assert.True(ran)
     End Sub
 
     <Fact>
@@ -176,6 +155,57 @@ Public Class EditorJobTests
                          Assert.Equal(5, ed.Caret.Position.Line)
                          frm.editClearBookmarksMenuItem.PerformClick()
                          Assert.Equal(0, ed.Document.Indicators.Count)
+                     End Sub)
+    End Sub
+    <Fact>
+    Public Sub FindReplaceAndGoToLineRefusingALinePastTheEnd()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim ed As SyntaxEditor = EditorOf(frm)
+                         frm.searchFindMenuItem.PerformClick()
+                         Dim find As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "Find and Replace")
+                         Dim boxes As TextBox() = find.Controls.OfType(Of TextBox)().ToArray()
+                         boxes(0).Text = "Sub"
+                         boxes(1).Text = "Function"
+                         find.Controls.OfType(Of Button)().First(Function(b) b.Text = "Replace All").PerformClick()
+                         find.Close()
+                         Assert.Equal(Source.Replace("Sub", "Function"), ed.Document.Text)
+                         answers.OnDialog = Sub(f)
+                                                Dim go As GoToLineForm = CType(f, GoToLineForm)
+                                                go.lineNumberTextBox.Text = "99"
+                                                go.okButton.PerformClick()
+                                                Assert.True(go.Visible)
+                                                go.lineNumberTextBox.Text = "6"
+                                                go.okButton.PerformClick()
+                                            End Sub
+                         frm.searchGoToLineMenuItem.PerformClick()
+                         Assert.Contains(answers.Seen, Function(s) s.EndsWith("Please enter a valid line number within the range."))
+                         Assert.Equal(5, ed.Caret.Position.Line)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PreferencesAreSavedToTheFileAndReadBack()
+        WithOpenFile(Sub(frm, answers, file)
+                         answers.OnDialog = Sub(f)
+                                                Dim d As dlgPreferences = CType(f, dlgPreferences)
+                                                d.txtLogFile.Text = "/tmp/pedit-com.log"
+                                                d.chkSoftEstop.Checked = Not d.chkSoftEstop.Checked
+                                                d.btnApply.PerformClick()
+                                            End Sub
+                         frm.PreferecnesMenuItem.PerformClick()
+                         Dim saved As String = System.IO.File.ReadAllText(Globals.FilePreferences)
+                         Assert.Contains("*logfilename,/tmp/pedit-com.log", saved)
+                         Assert.Contains("*softestop," & Globals.SoftEstopActive.ToString(), saved)
+                         ' The next start reads the file as the window's constructor does.
+                         System.IO.File.WriteAllText(Globals.FilePreferences, saved.Replace("/tmp/pedit-com.log", "/tmp/other.log"))
+                         ProjectModuleMain.LoadPreferences(Globals.FilePreferences)
+                         Dim shown As String = Nothing
+                         answers.OnDialog = Sub(f)
+                                                shown = CType(f, dlgPreferences).txtLogFile.Text
+                                                f.DialogResult = DialogResult.Cancel
+                                            End Sub
+                         frm.PreferecnesMenuItem.PerformClick()
+                         Assert.Equal("/tmp/other.log", shown)
                      End Sub)
     End Sub
 End Class

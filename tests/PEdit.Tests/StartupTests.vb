@@ -8,7 +8,7 @@ Imports Xunit
 Public Class StartupTests
 
     ' The trial's start date as the code stores it: each character of the date's text moved up by two.
-    Private Shared Sub StoreTrialStart(ByVal started As Date)
+    Friend Shared Sub StoreTrialStart(ByVal started As Date)
         Registry.ClassesRoot.DeleteSubKeyTree("MelviNex", False)
         Dim stored As String = ""
         For Each c As Char In CStr(started)
@@ -37,6 +37,10 @@ Public Class StartupTests
                                    Dim program As Reflection.Assembly = GetType(pEdit).Assembly
                                    For Each part As Reflection.Assembly In program.GetReferencedAssemblies().Select(Function(n) Reflection.Assembly.Load(n)).Where(Function(a) Not a.GlobalAssemblyCache).Concat({program})
                                        For Each m As Type In part.GetTypes().Where(Function(t) t.IsDefined(GetType(CompilerServices.StandardModuleAttribute), False))
+                                           ' The initializer sets only the fields declared with a value; the others go back to empty.
+                                           For Each f As Reflection.FieldInfo In m.GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).Where(Function(x) Not x.IsLiteral)
+                                               f.SetValue(Nothing, If(f.FieldType.IsValueType, Activator.CreateInstance(f.FieldType), Nothing))
+                                           Next
                                            m.TypeInitializer?.Invoke(Nothing, Nothing)
                                        Next
                                    Next

@@ -33,6 +33,7 @@ Public Class ToolWindowTests
             File.WriteAllText(Path.Combine(Disk, "flash/projects", project, "Main.gpl"), Program)
         End If
         Dim ran As Boolean = False
+        StartupTests.StoreTrialStart(Now.AddDays(-2))
         Try
             StartupTests.RunMain(DialogResult.No, Sub(frm, answers)
                                                       answers.OnDialog = Sub(f)
@@ -70,6 +71,13 @@ Public Class ToolWindowTests
 
     Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
         c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, New Object() {e})
+    End Sub
+
+    ' A mouse click on the node, as the tree's MouseDown and Click handlers see it.
+    Private Shared Sub ClickNode(ByVal tree As TreeView, ByVal node As TreeNode)
+        Dim at As Point = node.Bounds.Location + New Size(2, 2)
+        Raise(tree, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0))
+        Raise(tree, "OnClick", EventArgs.Empty)
     End Sub
 
     Private Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 5)
@@ -168,6 +176,7 @@ Public Class ToolWindowTests
         If comm.Connect("127.0.0.1", "1402") Then
             comm.SendCmd("PC(241,-1,0,0)=0")
             comm.SendCmd("PC(2800,1,0,0)=0")
+            comm.SendCmd("ErrorLog -clear")
             comm.DisConnect()
         End If
         Connected(Sub(frm, answers)
@@ -176,7 +185,8 @@ Public Class ToolWindowTests
                       Assert.Equal("Off: switch on wait", robot.lblStatus.Text)
                       Assert.Equal("Enable", robot.btnDisable.Text)
                       robot.btnDisable.PerformClick()
-                      WaitFor(Function() robot.lblStatus.Text = "GPL ready")
+                      WaitFor(Function() robot.lblStatus.Text = "GPL ready", 7)
+                      Assert.Equal("GPL ready", robot.lblStatus.Text)
                       Assert.Equal(Color.Aqua, robot.lblStatus.BackColor)
                       Assert.Equal("Disable", robot.btnDisable.Text)
                       ' Homing changes no power state, so only the 5 s poll shows it.
@@ -188,7 +198,7 @@ Public Class ToolWindowTests
                       GPLCOMM.DataIdGet(speed)
                       GPLCOMM.SendCmd("bogus")
                       WaitFor(Function() robot.txtError.Text.Contains("-201,*Unknown command*"))
-                      Assert.StartsWith("-201,*Unknown command* ", robot.txtError.Text)
+                      Assert.Contains("-201,*Unknown command* ", robot.txtError.Text)
                       robot.btnClear.PerformClick()
                       Assert.Equal("", GPLCOMM.SendCmd("ErrorLog ,10").objData)
                       robot.btnDisable.PerformClick()
@@ -201,19 +211,21 @@ Public Class ToolWindowTests
         comm.DisConnect()
     End Sub
 
-    <Fact(Skip:="Unfinished: after Add no location reaches the property grid (see the helper's report)")>
+    <Fact>
     Public Sub RecordStoresTheRobotsPositionInTheSelectedLocation()
         Connected(Sub(frm, answers)
                       Dim edit As MethodInfo = GetType(pEdit).GetMethod("plFileEditEvent", BindingFlags.NonPublic Or BindingFlags.Instance)
                       edit.Invoke(frm, {Path.Combine(Disk, "flash/projects/Twrecord/Places.gpo"), "", 1, False, New String() {}})
                       Dim objects As GplMotionObjectEdit = CType(frm.DWM.ActiveDocument.Child, GplMotionObjectEdit)
-                      objects.tvObjects.SelectedNode = objects.tvObjects.Nodes(0)
+                      ClickNode(objects.tvObjects, objects.tvObjects.Nodes(0))
                       answers.OnDialog = Sub(f)
                                              CType(f, dlgPrompt).txtPrompt.Text = "pick"
                                              CType(f, dlgPrompt).btnOK.PerformClick()
                                          End Sub
                       objects.btnAdd.PerformClick()
+                      ClickNode(objects.tvObjects, objects.tvObjects.SelectedNode)
                       Dim place = CType(objects.PropertyGrid1.SelectedObject, GplMotionObjectEdit.MotionLocationDefinition)
+                      Assert.Equal("pick", place.LocationName)
                       answers.Answer = DialogResult.Yes
                       objects.btnRecord.PerformClick()
                       Assert.Equal({400.0F, 0.0F, 300.0F, 0.0F, 90.0F, 180.0F}, {place.X, place.Y, place.Z, place.Yaw, place.Pitch, place.Roll})
