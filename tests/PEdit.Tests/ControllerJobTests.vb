@@ -78,13 +78,9 @@ Public Class ControllerJobTests
             Assert.True(ran, "the editor closed before the job ran")
         Finally
             DropPreferences()
-            Dim comm As New Communications
-            If comm.Connect("127.0.0.1", "1402") Then
-                For Each p As String In projects
-                    comm.UnloadProject(p)
-                Next
-                comm.DisConnect()
-            End If
+            For Each p As String In projects
+                Ask("UNLOAD " & p)
+            Next
             For Each p As String In projects
                 For Each folder As String In {Path.Combine(Disk, "flash/projects", p), Path.Combine(Disk, "GPL", p)}
                     If Directory.Exists(folder) Then Directory.Delete(folder, True)
@@ -92,6 +88,19 @@ Public Class ControllerJobTests
             Next
         End Try
     End Sub
+
+    ' One request to the controller on a connection of the test's own (the client's Communications keeps its state per process).
+    Private Shared Function Ask(ByVal request As String) As String
+        Using c As New Net.Sockets.TcpClient("127.0.0.1", 1402), reader As New StreamReader(c.GetStream())
+            Dim bytes As Byte() = Text.Encoding.ASCII.GetBytes(request & vbCrLf)
+            c.GetStream().Write(bytes, 0, bytes.Length)
+            Dim reply As String = ""
+            Do Until reply.Contains("</STATUS>")
+                reply &= reader.ReadLine() & vbLf
+            Loop
+            Return reply
+        End Using
+    End Function
 
     Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T
         Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
@@ -300,15 +309,12 @@ Public Class ControllerJobTests
     <Fact>
     Public Sub SteppingContinuePauseStopAndSetNextLineMoveTheCurrentLine()
         Connected(Sub(frm, answers)
-                      AddHandler Application.ThreadException, Sub(o, e) File.AppendAllText("/tmp/cj2-exc.txt", e.Exception.ToString() & vbLf) 'CJ2DBG
                       StartWithBreak(frm, "Cjstep")
                       Debug(frm, frm.tbStepOver)
                       WaitFor(Function() DebugLine(frm) = 4)
-                      If DebugLine(frm) <> 4 Then File.WriteAllText("/tmp/cj2-dbg5.txt", CStr(frm.cbThreads.SelectedItem) & "|" & String.Join(";", answers.Seen) & "|" & GPLCOMM.ThreadShow("Cjstep").objLineNumber & "|" & frm.DWM.ActiveDocument.Text & "|" & frm.DWM.Documents.Count & "|" & String.Join(",", frm.cbThreads.Items.Cast(Of String))) 'CJ2DBG
                       Assert.Equal(4, DebugLine(frm))
                       Debug(frm, frm.tbStepInto)
                       WaitFor(Function() DebugLine(frm) = 5)
-                      If DebugLine(frm) <> 5 Then File.WriteAllText("/tmp/cj2-dbg5.txt", CStr(Field(Of Object)(GPLCOMM, "EventTimer").Enabled) & "|" & CStr(GetType(Communications).Assembly.GetType("TcpGplEdit.ModuleMain").GetField("SyncEventBuffer").GetValue(Nothing).Count) & "|" & String.Join(",", Diagnostics.Process.GetCurrentProcess().Threads.Count) & "|" & CStr(frm.cbThreads.SelectedItem) & "|" & String.Join(";", answers.Seen) & "|" & GPLCOMM.ThreadShow("Cjstep").objLineNumber & "|" & frm.DWM.ActiveDocument.Text & "|" & frm.DWM.Documents.Count & "|" & String.Join(",", frm.cbThreads.Items.Cast(Of String))) 'CJ2DBG
                       Assert.Equal(5, DebugLine(frm))
                       Debug(frm, frm.tbStepOut)
                       WaitFor(Function() DebugLine(frm) = 6)
@@ -390,10 +396,6 @@ Public Class ControllerJobTests
                       GPLCOMM.DataIdPut(power)
                       GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.toolBar, {New ToolBarButtonClickEventArgs(frm.robPanic)})
                   End Sub)
-        Dim comm As New Communications
-        comm.Connect("127.0.0.1", "1402")
-        comm.DataIdGet(power)
-        comm.DisConnect()
-        Assert.Equal("0", CStr(power.objDataValue))
+        Assert.Contains(" = 0</DATA>", Ask("PD 241,-1,0,0"))
     End Sub
 End Class
