@@ -157,6 +157,7 @@ Public Class EditorJobTests
                          Assert.Equal(0, ed.Document.Indicators.Count)
                      End Sub)
     End Sub
+
     <Fact>
     Public Sub FindReplaceAndGoToLineRefusingALinePastTheEnd()
         WithOpenFile(Sub(frm, answers, file)
@@ -169,15 +170,20 @@ Public Class EditorJobTests
                          find.Controls.OfType(Of Button)().First(Function(b) b.Text = "Replace All").PerformClick()
                          find.Close()
                          Assert.Equal(Source.Replace("Sub", "Function"), ed.Document.Text)
+                         Dim refused As Boolean = False
                          answers.OnDialog = Sub(f)
                                                 Dim go As GoToLineForm = CType(f, GoToLineForm)
                                                 go.lineNumberTextBox.Text = "99"
-                                                go.okButton.PerformClick()
-                                                Assert.True(go.Visible)
-                                                go.lineNumberTextBox.Text = "6"
-                                                go.okButton.PerformClick()
+                                                ' Pressed once the answers are back, so that they answer the refusal too.
+                                                go.BeginInvoke(Sub()
+                                                                   go.okButton.PerformClick()
+                                                                   refused = go.Visible
+                                                                   go.lineNumberTextBox.Text = "6"
+                                                                   go.okButton.PerformClick()
+                                                               End Sub)
                                             End Sub
                          frm.searchGoToLineMenuItem.PerformClick()
+                         Assert.True(refused)
                          Assert.Contains(answers.Seen, Function(s) s.EndsWith("Please enter a valid line number within the range."))
                          Assert.Equal(5, ed.Caret.Position.Line)
                      End Sub)
@@ -207,5 +213,102 @@ Public Class EditorJobTests
                          frm.PreferecnesMenuItem.PerformClick()
                          Assert.Equal("/tmp/other.log", shown)
                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheVersionAndActivationRefusesAKeyThatIsNotValid()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim shown As String() = Nothing
+                         answers.OnDialog = Sub(f)
+                                                Dim about As frmAbout = CType(f, frmAbout)
+                                                shown = {about.Text, about.lblInfo.Text, about.lblBuildDate.Text}
+                                                f.Close()
+                                            End Sub
+                         frm.helpAboutMenuItem.PerformClick()
+                         Dim v As Version = GetType(pEdit).Assembly.GetName().Version
+                         Assert.Equal("About Guidance Development Environment", shown(0))
+                         Assert.StartsWith("Version: " & v.Major & "." & v.Minor, shown(1))
+                         Assert.Equal("Build Date: " & New AssemblyInfo().BuildDate, shown(2))
+                         Dim opened As String = Nothing
+                         answers.OnDialog = Sub(f)
+                                                opened = f.GetType().Name
+                                                f.Controls.Find("txtActivateKey", True)(0).Text = "ABCD-1234-EFGH"
+                                                f.BeginInvoke(Sub()
+                                                                  CType(f.Controls.Find("btnActivate", True)(0), Button).PerformClick()
+                                                                  f.Close()
+                                                              End Sub)
+                                            End Sub
+                         frm.helpProductActivationMenuItem.PerformClick()
+                         Assert.Equal("dlgRegister", opened)
+                         Assert.True(answers.Seen.Last().StartsWith("Activation Failed:") OrElse answers.Seen.Last().StartsWith("Authentication Failed:"), answers.Seen.Last())
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheMotionObjectEditorAddsALocationSavesAndReopensIt()
+        WithOpenFile(Sub(frm, answers, gpl)
+                         Dim file As String = Path.Combine(Folder, "motion.gpo")
+                         System.IO.File.WriteAllText(file, "")
+                         ' A .gpo file opens from the project manager, whose file edit event the window handles.
+                         Dim edit As MethodInfo = GetType(pEdit).GetMethod("plFileEditEvent", BindingFlags.NonPublic Or BindingFlags.Instance)
+                         edit.Invoke(frm, {file, "", CInt(Globals.Resource.PClocal), False, New String() {}})
+                         Dim ed As GplMotionObjectEdit = CType(frm.DWM.ActiveDocument.Child, GplMotionObjectEdit)
+                         ed.tvObjects.SelectedNode = ed.tvObjects.Nodes.Cast(Of TreeNode)().First(Function(n) CType(n.Tag, GplMotionObjectEdit.ObjectType) = GplMotionObjectEdit.ObjectType.MotionLocationRoot)
+                         answers.OnDialog = Sub(f)
+                                                CType(f, dlgPrompt).txtPrompt.Text = "pick"
+                                                CType(f, dlgPrompt).btnOK.PerformClick()
+                                            End Sub
+                         ed.AddMenuItem.PerformClick()
+                         Assert.Contains("Enter Motion Block name:", answers.Seen)
+                         frm.fileSaveMenuItem.PerformClick()
+                         Dim saved As String = System.IO.File.ReadAllText(file)
+                         Assert.Contains("pick", saved)
+                         frm.DWM.ActiveDocument.Close()
+                         edit.Invoke(frm, {file, saved, CInt(Globals.Resource.PClocal), False, New String() {}})
+                         ed = CType(frm.DWM.ActiveDocument.Child, GplMotionObjectEdit)
+                         Assert.Contains("pick", ed.tvObjects.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).Select(Function(n) n.Text))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheObjectBrowserFromTheViewMenuShowsClassesMembersAndDescriptions()
+        WithOpenFile(Sub(frm, answers, file)
+                         frm.viewObjectbrowser.PerformClick()
+                         Dim w As ActiproSoftware.DockableWindow.DWToolWindow = frm.DWM.ToolWindows.Cast(Of ActiproSoftware.DockableWindow.DWToolWindow)().Single(Function(t) t.Child.GetType().Name = "ObjectBrowser")
+                         Assert.True(w.Child.Visible)
+                         Dim tree As TreeView = CType(w.Child.Controls.Find("tvObjects", True)(0), TreeView)
+                         Dim location As TreeNode = tree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Location")
+                         tree.SelectedNode = location.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text.StartsWith("Type"))
+                         Assert.Equal("Description: 0 for Cartesian coordinates, 1 for joint angles.", w.Child.Controls.Find("lblDescription", True)(0).Text)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OutliningHidesTheSelectionAndTheWindowSplits()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim ed As SyntaxEditor = EditorOf(frm)
+                         Box(frm).Select(Source.IndexOf("    Public"), Source.IndexOf("    Sub Other") - Source.IndexOf("    Public"))
+                         frm.outliningHideSelectionMenuItem.PerformClick()
+                         Dim node As OutliningNode = ed.Document.Outlining.RootNode.FindNodeRecursive(Source.IndexOf("Dim"))
+                         Assert.False(node.Expanded)
+                         frm.windowSplitHorizontallyMenuItem.PerformClick()
+                         Assert.True(ed.HasHorizontalSplit AndAlso Not ed.HasVerticalSplit)
+                         frm.windowSplitFourWayMenuItem.PerformClick()
+                         Assert.True(ed.HasHorizontalSplit AndAlso ed.HasVerticalSplit)
+                         frm.windowNoSplitsMenuItem.PerformClick()
+                         Assert.False(ed.HasHorizontalSplit OrElse ed.HasVerticalSplit)
+                         Assert.True(frm.windowNoSplitsMenuItem.Checked)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GoToDefinitionJumpsToAMethodOfTheOpenFile()
+        Dim text As String = Source.Replace("Dim s As String = ""hi""", "Other()")
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim ed As SyntaxEditor = EditorOf(frm)
+                         Box(frm).Select(text.IndexOf("Other()") + 3, 0)
+                         CType(frm.DWM.ActiveDocument.Child, GEdit).EditorGotoDefinition.PerformClick()
+                         Assert.Equal(text.IndexOf("Sub Other"), ed.SelectedView.Selection.StartOffset)
+                     End Sub, "call.gpl", text)
     End Sub
 End Class
