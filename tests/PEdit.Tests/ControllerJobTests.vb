@@ -90,7 +90,7 @@ Public Class ControllerJobTests
     End Sub
 
     ' One request to the controller on a connection of the test's own (the client's Communications keeps its state per process).
-    Private Shared Function Ask(ByVal request As String) As String
+    Friend Shared Function Ask(ByVal request As String) As String
         Using c As New Net.Sockets.TcpClient("127.0.0.1", 1402), reader As New StreamReader(c.GetStream())
             Dim bytes As Byte() = Text.Encoding.ASCII.GetBytes(request & vbCrLf)
             c.GetStream().Write(bytes, 0, bytes.Length)

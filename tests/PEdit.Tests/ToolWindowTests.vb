@@ -52,12 +52,10 @@ Public Class ToolWindowTests
             Assert.True(ran, "the editor's window did not start")
         Finally
             If project IsNot Nothing Then
-                Dim comm As New Communications
-                If comm.Connect("127.0.0.1", "1402") Then
-                    comm.SendCmd("Stop " & project)
-                    comm.UnloadProject(project)
-                    comm.DisConnect()
-                End If
+                ' A second Communications in this process would keep an event thread that takes the next
+                ' editor's events, so the clean-up talks to the controller over a plain connection.
+                ControllerJobTests.Ask("Stop " & project)
+                ControllerJobTests.Ask("UNLOAD " & project)
                 For Each folder As String In {Path.Combine(Disk, "flash/projects", project), Path.Combine(Disk, "GPL", project)}
                     If Directory.Exists(folder) Then Directory.Delete(folder, True)
                 Next
@@ -171,14 +169,10 @@ Public Class ToolWindowTests
     <Fact>
     Public Sub RobotPanelShowsAndSetsPowerSpeedHomeAndErrors()
         Dim speed As New Communications.DataIDObj With {.objDataID = 601, .objDataUnit1 = -1}
-        Dim comm As New Communications
         ' Power off and not homed, as after the controller's start.
-        If comm.Connect("127.0.0.1", "1402") Then
-            comm.SendCmd("PC(241,-1,0,0)=0")
-            comm.SendCmd("PC(2800,1,0,0)=0")
-            comm.SendCmd("ErrorLog -clear")
-            comm.DisConnect()
-        End If
+        ControllerJobTests.Ask("PC(241,-1,0,0)=0")
+        ControllerJobTests.Ask("PC(2800,1,0,0)=0")
+        ControllerJobTests.Ask("ErrorLog -clear,-1")
         Connected(Sub(frm, answers)
                       frm.toolRobotControlMenuItem.PerformClick()
                       Dim robot As GplRobot = Window(Of GplRobot)(frm, "ControlRobot")
@@ -206,9 +200,7 @@ Public Class ToolWindowTests
                       Assert.DoesNotContain(answers.Seen, Function(s) s.StartsWith("Error"))
                   End Sub)
         Assert.Equal("80", speed.objDataValue)
-        comm.Connect("127.0.0.1", "1402")
-        comm.SendCmd("PC(601,-1,0,0)=50")
-        comm.DisConnect()
+        ControllerJobTests.Ask("PC(601,-1,0,0)=50")
     End Sub
 
     <Fact>
