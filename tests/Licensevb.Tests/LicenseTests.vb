@@ -3,16 +3,6 @@ Imports Microsoft.Win32
 Imports Xunit
 
 Public Class LicenseTests
-    ' The trial's start date as the code stores it: each character of the date's text moved up by two.
-    Private Shared Sub StoreTrialStart(ByVal started As Date)
-        Registry.ClassesRoot.DeleteSubKeyTree("MelviNex", False)
-        Dim stored As String = ""
-        For Each c As Char In CStr(started)
-            stored &= Chr(Asc(c) + 2)
-        Next
-        Registry.ClassesRoot.CreateSubKey("System.Options").SetValue("bios", stored)
-    End Sub
-
     <Fact>
     Public Sub TrialCountsDaysFromTheStoredStartAndEndsAfterThirty()
         Dim daysLeft As Integer

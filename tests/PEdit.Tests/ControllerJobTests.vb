@@ -60,7 +60,7 @@ Public Class ControllerJobTests
     ' are made on the flash first and taken away from the controller (memory, threads, flash) at the end.
     Private Shared Sub Connected(ByVal use As Action(Of pEdit, ModalAnswerer), ByVal ParamArray projects() As String)
         StartStandIns()
-        StartupTests.StoreTrialStart(Now.AddDays(-2))
+        StoreTrialStart(Now.AddDays(-2))
         For Each p As String In projects
             MakeProject(p)
         Next
@@ -198,7 +198,7 @@ Public Class ControllerJobTests
     <Fact>
     Public Sub AWrongAddressEndsInTheConnectionFailureMessage()
         StartStandIns()
-        StartupTests.StoreTrialStart(Now.AddDays(-2))
+        StoreTrialStart(Now.AddDays(-2))
         Dim answers As ModalAnswerer = StartupTests.RunMain(DialogResult.No, Sub(frm, a)
                                                                                  SetAddress(frm, a, "127.0.0.2")
                                                                                  Dim shown As Integer = 0

@@ -37,7 +37,7 @@ Public Class EditorJobTests
         Directory.CreateDirectory(Folder)
         Dim file As String = Path.Combine(Folder, name)
         System.IO.File.WriteAllText(file, text)
-        StartupTests.StoreTrialStart(Now.AddDays(-2))
+        StoreTrialStart(Now.AddDays(-2))
         Dim ran As Boolean = False
         StartupTests.RunMain(DialogResult.No, Sub(frm, answers)
                                                   FileDialogAnswers(answers, file)

@@ -1,21 +1,10 @@
 Imports System.IO
 Imports System.Threading
-Imports Microsoft.Win32
 Imports PEdit
 Imports Xunit
 
 ' Starts the editor as its Sub Main does, behind a running trial, and looks at the main window it opens.
 Public Class StartupTests
-
-    ' The trial's start date as the code stores it: each character of the date's text moved up by two.
-    Friend Shared Sub StoreTrialStart(ByVal started As Date)
-        Registry.ClassesRoot.DeleteSubKeyTree("MelviNex", False)
-        Dim stored As String = ""
-        For Each c As Char In CStr(started)
-            stored &= Chr(Asc(c) + 2)
-        Next
-        Registry.ClassesRoot.CreateSubKey("System.Options").SetValue("bios", stored)
-    End Sub
 
     ' Runs Sub Main on a thread of its own (Main names its thread, which a thread allows once), with
     ' answers made there for the dialogs it shows. Once the main window is up and its start (the licence

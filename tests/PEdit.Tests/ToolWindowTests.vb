@@ -33,7 +33,7 @@ Public Class ToolWindowTests
             File.WriteAllText(Path.Combine(Disk, "flash/projects", project, "Main.gpl"), Program)
         End If
         Dim ran As Boolean = False
-        StartupTests.StoreTrialStart(Now.AddDays(-2))
+        StoreTrialStart(Now.AddDays(-2))
         Try
             StartupTests.RunMain(DialogResult.No, Sub(frm, answers)
                                                       answers.OnDialog = Sub(f)
