@@ -357,7 +357,7 @@ Public Class ControllerJobTests
     End Sub
 
     <Fact>
-    Public Sub EvaluateShowsAVariableWhilePaused()
+    Public Sub EvaluateAndQuickInfoShowAVariableWhilePaused()
         Connected(Sub(frm, answers)
                       StartWithBreak(frm, "Cjeval")
                       Debug(frm, frm.tbStepOver)
@@ -368,6 +368,7 @@ Public Class ControllerJobTests
                       g.EditorEvaluatorMenuItem.PerformClick()
                       Dim eval As dlgEvaluate = Application.OpenForms.OfType(Of dlgEvaluate)().First()
                       Assert.Equal("5", eval.txtResult.Text)
+                      Assert.Equal("5", EditorJobTests.QuickInfo(g.SyntaxEditor1, at + 1))
                   End Sub, "Cjeval")
     End Sub
 

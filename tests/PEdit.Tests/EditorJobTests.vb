@@ -19,6 +19,29 @@ Public Class EditorJobTests
         Return EditorOf(frm).Controls.OfType(Of RichTextBox)().First()
     End Function
 
+    ' Types text into the editor as the keyboard does: each key press, then its character in the text box.
+    Private Shared Sub Type(ByVal frm As pEdit, ByVal text As String)
+        For Each c As Char In text
+            Dim e As New KeyPressEventArgs(c)
+            GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box(frm), {e})
+            If Not e.Handled Then Box(frm).SelectedText = c
+        Next
+    End Sub
+
+    ' Rests the mouse on the character at offset and returns the quick info shown under it ("" for none).
+    Friend Shared Function QuickInfo(ByVal ed As SyntaxEditor, ByVal offset As Integer) As String
+        Dim b As RichTextBox = ed.Controls.OfType(Of RichTextBox)().First()
+        Dim tip As Label = ed.Controls.OfType(Of Label)().Single()
+        Dim p As Point = b.GetPositionFromCharIndex(offset)
+        GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {New MouseEventArgs(MouseButtons.None, 0, p.X + 2, p.Y + 2, 0)})
+        Dim until As Date = Now.AddSeconds(2)
+        Do Until tip.Visible OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return If(tip.Visible, tip.Text, "")
+    End Function
+
     ' Opens a drop-down list of the toolbar as its button does.
     Private Shared Sub Popup(ByVal menu As ContextMenu)
         GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
@@ -310,5 +333,95 @@ Public Class EditorJobTests
                          CType(frm.DWM.ActiveDocument.Child, GEdit).EditorGotoDefinition.PerformClick()
                          Assert.Equal(text.IndexOf("Sub Other"), ed.SelectedView.Selection.StartOffset)
                      End Sub, "call.gpl", text)
+    End Sub
+
+    <Fact>
+    Public Sub MemberListOnADotAndQuickInfoOnAMemberFromClassDef()
+        Dim text As String = "Module Demo" & vbLf & "    Sub Main()" & vbLf & "        Dim loc As Location" & vbLf &
+            "        loc.Type = 1" & vbLf & "        loc" & vbLf & "    End Sub" & vbLf & "End Module" & vbLf
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim ed As SyntaxEditor = EditorOf(frm)
+                         ' The Dim gives the variable its class, whose members ClassDef.pcs lists.
+                         Box(frm).Select(text.IndexOf("loc" & vbLf) + 3, 0)
+                         Type(frm, ".")
+                         Dim list As ListBox = ed.Controls.OfType(Of ListBox)().Single()
+                         Assert.True(list.Visible)
+                         Assert.Contains("Type", list.Items.Cast(Of Object)().Select(Function(i) i.ToString()))
+                         ' A letter picks the first member it starts, and Enter puts it in.
+                         Type(frm, "T")
+                         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box(frm), {New KeyEventArgs(Keys.Enter)})
+                         Assert.False(list.Visible)
+                         Assert.Contains("        loc.Type" & vbLf, ed.Document.Text)
+                         Assert.Equal("Location.Type", QuickInfo(ed, text.IndexOf("Type") + 1))
+                     End Sub, "members.gpl", text)
+    End Sub
+
+    <Fact>
+    Public Sub TheLanguageMenuLoadsACustomDefinitionReloadsGplAndReparses()
+        Dim custom As String = Path.Combine(Folder, "Custom.xml")
+        Directory.CreateDirectory(Folder)
+        System.IO.File.WriteAllText(custom, "<Language Key=""Custom""><Words Key=""ReservedWordToken"" Color=""Red"">Demo</Words></Language>")
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim ed As SyntaxEditor = EditorOf(frm)
+                         Dim b As RichTextBox = Box(frm)
+                         Dim colourOf As Func(Of String, Integer) = Function(word)
+                                                                       b.Select(Source.IndexOf(word), word.Length)
+                                                                       Return b.SelectionColor.ToArgb()
+                                                                   End Function
+                         FileDialogAnswers(answers, custom)
+                         frm.languageCustomMenuItem.PerformClick()
+                         Assert.Equal("Custom", ed.Document.Language.Key)
+                         Assert.Equal(Color.Red.ToArgb(), colourOf("Demo"))
+                         Assert.NotEqual(Color.Blue.ToArgb(), colourOf("Module"))
+                         frm.languageGPLMenuItem.PerformClick()
+                         Assert.Equal("GPL", ed.Document.Language.Key)
+                         Assert.Equal(Color.Blue.ToArgb(), colourOf("Module"))
+                         b.Select(Source.IndexOf("Module"), 6)
+                         b.SelectionColor = Color.Black
+                         frm.languageReparseDocumentMenuItem.PerformClick()
+                         Assert.Equal(Color.Blue.ToArgb(), colourOf("Module"))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub IncrementalSearchFindsAsItIsTyped()
+        WithOpenFile(Sub(frm, answers, file)
+                         Box(frm).Select(0, 0)
+                         frm.searchIncrementalSearchMenuItem.PerformClick()
+                         Type(frm, "Oth")
+                         Assert.Equal(Source.IndexOf("Other"), EditorOf(frm).SelectedView.Selection.StartOffset)
+                         Assert.Equal("Incremental Search: Oth", frm.messagePanel.Text)
+                         Type(frm, "q")
+                         Assert.Equal("Incremental Search: Othq (not found)", frm.messagePanel.Text)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheViewMenuAndHelpContentsShowHiddenToolWindowsAndTheDefaultLayoutShowsThemAll()
+        WithOpenFile(Sub(frm, answers, file)
+                         Dim windows As ActiproSoftware.DockableWindow.DWToolWindow() = frm.DWM.ToolWindows.Cast(Of ActiproSoftware.DockableWindow.DWToolWindow)().ToArray()
+                         Dim shown As Func(Of ActiproSoftware.DockableWindow.DWToolWindow, Boolean) = Function(w) w.Child.Parent.Parent IsNot Nothing
+                         Dim opened As New List(Of String)
+                         For Each item As MenuItem In frm.viewMenu.MenuItems.Cast(Of MenuItem)().Where(Function(m) m.Visible AndAlso m.Text <> "-" AndAlso m.MenuItems.Count = 0)
+                             For Each w In windows
+                                 w.Hide()
+                             Next
+                             item.PerformClick()
+                             Dim now As ActiproSoftware.DockableWindow.DWToolWindow = windows.Single(shown)
+                             Assert.True(now.Active AndAlso now.Child.Visible)
+                             opened.Add(now.Text)
+                         Next
+                         ' The designer hides the Virtual Pendant's item.
+                         Assert.Equal(windows.Select(Function(w) w.Text).Where(Function(t) t <> "Virtual Pendant").OrderBy(Function(t) t), opened.OrderBy(Function(t) t))
+                         ' Help contents opens the object browser beside the help (which Mono's Help.ShowHelp leaves undone).
+                         windows.Single(shown).Hide()
+                         frm.helpContentsMenuItem.PerformClick()
+                         Assert.True(windows.Single(shown).Active AndAlso windows.Single(shown).Child.GetType().Name = "ObjectBrowser")
+                         frm.toolLoadDefaultLayout.PerformClick()
+                         Assert.All(windows, Sub(w) Assert.True(shown(w), w.Text))
+                         ' Hiding the window on top of a panel shows the next one there.
+                         windows.Single(Function(w) w.Text = "Robot Control").Hide()
+                         Assert.True(windows.Single(Function(w) w.Text = "GPL Object Browser").Child.Visible)
+                     End Sub)
     End Sub
 End Class

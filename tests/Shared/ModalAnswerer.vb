@@ -13,7 +13,8 @@ Public Class ModalAnswerer
     Public Answer As DialogResult
     Public OnDialog As Action(Of Form)
     Private WithEvents Tick As New Timer With {.Interval = 50}
-    ' The dialogs answered and still showing; Mono shows the same dialog form again on a later ShowDialog.
+    ' The dialogs answered and still showing; Mono shows the same dialog form again on a later ShowDialog,
+    ' at times before a tick has seen it hidden, so a form leaves the set as soon as it hides.
     Private ReadOnly Answered As New HashSet(Of Form)
 
     Public Sub New(Optional ByVal answer As DialogResult = DialogResult.OK)
@@ -25,6 +26,13 @@ Public Class ModalAnswerer
         Answered.RemoveWhere(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal OrElse Not f.Visible OrElse Not Answered.Add(f) Then Continue For
+            Dim hidden As EventHandler = Nothing
+            hidden = Sub()
+                         If f.Visible Then Return
+                         Answered.Remove(f)
+                         RemoveHandler f.VisibleChanged, hidden
+                     End Sub
+            AddHandler f.VisibleChanged, hidden
             If f.GetType().Name = "MessageBoxForm" Then
                 Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Seen.Add(f.Text & ": " & CStr(text?.GetValue(f)))

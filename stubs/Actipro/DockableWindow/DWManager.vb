@@ -167,7 +167,17 @@ Namespace ActiproSoftware.DockableWindow
         End Sub
 
         Friend Sub HideWindow(ByVal window As DWWindowBase)
-            If window.Shown Then CType(window.Page.Parent, TabControl).TabPages.Remove(window.Page)
+            If window.Shown Then
+                Dim tabs As TabControl = CType(window.Page.Parent, TabControl)
+                tabs.TabPages.Remove(window.Page)
+                ' Mono keeps the selected index after a remove without showing the page now at it; selecting it again shows it.
+                Dim index As Integer = tabs.SelectedIndex
+                Dim loading As Boolean = m_Loading
+                m_Loading = True
+                tabs.SelectedIndex = -1
+                tabs.SelectedIndex = index
+                m_Loading = loading
+            End If
             UpdateState()
         End Sub
 

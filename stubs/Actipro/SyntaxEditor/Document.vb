@@ -225,7 +225,7 @@ Namespace ActiproSoftware.SyntaxEditor
             ' Spaces and line ends keep the colour of the run they are in, so runs stay long.
             Dim current As Integer = 0
             For Each t As Token In AllTokens(Tokens)
-                If t.EndOffset <= startOffset OrElse t.StartOffset >= endOffset Then Continue For
+                If t.EndOffset < startOffset OrElse t.StartOffset >= endOffset Then Continue For
                 Dim text As String = t.Text.Substring(Math.Max(0, startOffset - t.StartOffset))
                 text = text.Substring(0, Math.Min(text.Length, endOffset - Math.Max(t.StartOffset, startOffset)))
                 Dim index As Integer = colors.IndexOf(m_Language.ColorOf(t.Key)) + 1

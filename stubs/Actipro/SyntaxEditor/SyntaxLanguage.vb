@@ -202,9 +202,10 @@ Namespace ActiproSoftware.SyntaxEditor
             End Get
         End Property
 
+        ''' <summary>Offset of the token's last character, so Tokens.IndexOf(EndOffset) is the token itself.</summary>
         Public ReadOnly Property EndOffset As Integer
             Get
-                Return StartOffset + Text.Length
+                Return StartOffset + Text.Length - 1
             End Get
         End Property
     End Class
