@@ -153,6 +153,9 @@ Public Class EditorJobTests
                          b.Select(0, 0)
                          frm.editPasteMenuItem.PerformClick()
                          Assert.StartsWith("DIM' demo", ed.Document.Text)
+                         b.Select(ed.Document.Text.IndexOf("Sub Other") - 2, 0)
+                         frm.editDeleteHorizontalWhitespaceMenuItem.PerformClick()
+                         Assert.Contains(vbLf & "Sub Other()", ed.Document.Text)
                          frm.EditLineNumberMenuItem.PerformClick()
                          Assert.False(ed.LineNumberMarginVisible)
                      End Sub)
@@ -268,7 +271,7 @@ Public Class EditorJobTests
     End Sub
 
     <Fact>
-    Public Sub TheMotionObjectEditorAddsALocationSavesAndReopensIt()
+    Public Sub TheMotionObjectEditorAddsEditsShowsCodeSavesAndReopensItsObjects()
         WithOpenFile(Sub(frm, answers, gpl)
                          Dim file As String = Path.Combine(Folder, "motion.gpo")
                          System.IO.File.WriteAllText(file, "")
@@ -276,20 +279,43 @@ Public Class EditorJobTests
                          Dim edit As MethodInfo = GetType(pEdit).GetMethod("plFileEditEvent", BindingFlags.NonPublic Or BindingFlags.Instance)
                          edit.Invoke(frm, {file, "", CInt(Globals.Resource.PClocal), False, New String() {}})
                          Dim ed As GplMotionObjectEdit = CType(frm.DWM.ActiveDocument.Child, GplMotionObjectEdit)
-                         ed.tvObjects.SelectedNode = ed.tvObjects.Nodes.Cast(Of TreeNode)().First(Function(n) CType(n.Tag, GplMotionObjectEdit.ObjectType) = GplMotionObjectEdit.ObjectType.MotionLocationRoot)
-                         answers.OnDialog = Sub(f)
-                                                CType(f, dlgPrompt).txtPrompt.Text = "pick"
-                                                CType(f, dlgPrompt).btnOK.PerformClick()
-                                            End Sub
-                         ed.AddMenuItem.PerformClick()
+                         For Each add As KeyValuePair(Of GplMotionObjectEdit.ObjectType, String) In {
+                                 New KeyValuePair(Of GplMotionObjectEdit.ObjectType, String)(GplMotionObjectEdit.ObjectType.MotionLocationRoot, "pick"),
+                                 New KeyValuePair(Of GplMotionObjectEdit.ObjectType, String)(GplMotionObjectEdit.ObjectType.MotionProfileRoot, "slow"),
+                                 New KeyValuePair(Of GplMotionObjectEdit.ObjectType, String)(GplMotionObjectEdit.ObjectType.MotionFrameRoot, "tool")}
+                             ed.tvObjects.SelectedNode = ed.tvObjects.Nodes.Cast(Of TreeNode)().First(Function(n) CType(n.Tag, GplMotionObjectEdit.ObjectType) = add.Key)
+                             answers.OnDialog = Sub(f)
+                                                    CType(f, dlgPrompt).txtPrompt.Text = add.Value
+                                                    CType(f, dlgPrompt).btnOK.PerformClick()
+                                                End Sub
+                             ed.AddMenuItem.PerformClick()
+                         Next
                          Assert.Contains("Enter Motion Block name:", answers.Seen)
+                         ' The profile's name edited in the property grid, which renames its node.
+                         ed.tvObjects.SelectedNode = ed.tvObjects.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).Single(Function(n) n.Text = "slow")
+                         Dim grid As PropertyGrid = ed.PropertyGrid1
+                         Dim item As GridItem = grid.SelectedGridItem
+                         Do Until item.Parent Is Nothing
+                             item = item.Parent
+                         Loop
+                         Dim name As GridItem = item.GridItems.Cast(Of GridItem)().SelectMany(Function(g) If(g.GridItems.Count > 0, g.GridItems.Cast(Of GridItem)(), {g})).Single(Function(g) g.Label = "ProfileName")
+                         name.PropertyDescriptor.SetValue(grid.SelectedObject, "fast")
+                         GetType(PropertyGrid).GetMethod("OnPropertyValueChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New PropertyValueChangedEventArgs(name, "slow")})
+                         Assert.Equal("fast", ed.tvObjects.SelectedNode.Text)
+                         Dim code As String = Nothing
+                         answers.OnDialog = Sub(f)
+                                                code = CType(f, dlgViewCode).rtData.Text
+                                                CType(f, dlgViewCode).btnClose.PerformClick()
+                                            End Sub
+                         ed.Button1.PerformClick()
+                         Assert.Contains("fast", code)
                          frm.fileSaveMenuItem.PerformClick()
                          Dim saved As String = System.IO.File.ReadAllText(file)
-                         Assert.Contains("pick", saved)
+                         Assert.All({"pick", "fast", "tool"}, Sub(n) Assert.Contains(n, saved))
                          frm.DWM.ActiveDocument.Close()
                          edit.Invoke(frm, {file, saved, CInt(Globals.Resource.PClocal), False, New String() {}})
                          ed = CType(frm.DWM.ActiveDocument.Child, GplMotionObjectEdit)
-                         Assert.Contains("pick", ed.tvObjects.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).Select(Function(n) n.Text))
+                         Assert.Equal({"pick", "fast", "tool"}, ed.tvObjects.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).Select(Function(n) n.Text))
                      End Sub)
     End Sub
 
