@@ -109,11 +109,11 @@ Public Class ControllerJobTests
         Return CType(owner.GetType().GetProperty(name, flags).GetValue(owner), T)
     End Function
 
-    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+    Friend Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
         c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, New Object() {e})
     End Sub
 
-    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 5)
+    Friend Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 5)
         Dim until As Date = Now.AddSeconds(seconds)
         Do Until done() OrElse Now > until
             Application.DoEvents()

@@ -23,7 +23,7 @@ Public Class EditorJobTests
     Private Shared Sub Type(ByVal frm As pEdit, ByVal text As String)
         For Each c As Char In text
             Dim e As New KeyPressEventArgs(c)
-            GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box(frm), {e})
+            ControllerJobTests.Raise(Box(frm), "OnKeyPress", e)
             If Not e.Handled Then Box(frm).SelectedText = c
         Next
     End Sub
@@ -33,12 +33,8 @@ Public Class EditorJobTests
         Dim b As RichTextBox = ed.Controls.OfType(Of RichTextBox)().First()
         Dim tip As Label = ed.Controls.OfType(Of Label)().Single()
         Dim p As Point = b.GetPositionFromCharIndex(offset)
-        GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {New MouseEventArgs(MouseButtons.None, 0, p.X + 2, p.Y + 2, 0)})
-        Dim until As Date = Now.AddSeconds(2)
-        Do Until tip.Visible OrElse Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
+        ControllerJobTests.Raise(b, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X + 2, p.Y + 2, 0))
+        ControllerJobTests.WaitFor(Function() tip.Visible, 2)
         Return If(tip.Visible, tip.Text, "")
     End Function
 
@@ -375,7 +371,7 @@ Public Class EditorJobTests
                          Assert.Contains("Type", list.Items.Cast(Of Object)().Select(Function(i) i.ToString()))
                          ' A letter picks the first member it starts, and Enter puts it in.
                          Type(frm, "T")
-                         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box(frm), {New KeyEventArgs(Keys.Enter)})
+                         ControllerJobTests.Raise(Box(frm), "OnKeyDown", New KeyEventArgs(Keys.Enter))
                          Assert.False(list.Visible)
                          Assert.Contains("        loc.Type" & vbLf, ed.Document.Text)
                          Assert.Equal("Location.Type", QuickInfo(ed, text.IndexOf("Type") + 1))
