@@ -173,6 +173,20 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub TypedLimitsBelowAThousandthShowANumberThatReadsBack()
+        Start()
+        Load(pdl)
+        For Each limit As Double In {0, 0.0005}
+            Type(main.txtRange_1, limit.ToString())
+            Assert.Equal(limit, main.Graph.Ymin)
+            Assert.Equal(limit, CDbl(main.txtRange_1.Text))
+            ' Leaving the box again reads its shown text back.
+            Raise(main.txtRange_1, "OnLeave", EventArgs.Empty)
+            Assert.Equal(limit, main.Graph.Ymin)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ClickShowsValuesDragZoomsInAndZoomOutKeepsTheEnd()
         Start()
         Load(pdl)
