@@ -114,6 +114,7 @@ Partial Public Class pEdit
                     RefreshControl(twType.ProjectManager)
                     RefreshControl(twType.FTP)
                     GPLCOMM.EnableMessageLogging = LogComEnabled
+                    UpdateToolbar()
                 End If
 
             Case PEdit.AppAction.FileExportProject
@@ -277,15 +278,23 @@ Partial Public Class pEdit
             Case PEdit.AppAction.FileSaveAsHtml
                 ' The export is always written to export.html beside the executable, replacing any
                 ' earlier export. Process.Start then opens it with the program associated with the
-                ' file type.
+                ' file type; where none opens it, the error is shown and the editor goes on.
                 Dim Path As String = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + "\export.html"
                 Me.editor.Document.SaveFileAsHtml(Path, CType(0, ActiproSoftware.SyntaxEditor.HtmlExportType), CType(1, ActiproSoftware.SyntaxEditor.LineEndStyle))
-                System.Diagnostics.Process.Start(Path)
+                Try
+                    System.Diagnostics.Process.Start(Path)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, "Open " & Path, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
 
             Case PEdit.AppAction.FileSaveAsRtf
                 Dim Path As String = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + "\export.rtf"
                 Me.editor.Document.SaveFileAsRtf(Path, Me.editor.Font, CType(1, ActiproSoftware.SyntaxEditor.LineEndStyle))
-                System.Diagnostics.Process.Start(Path)
+                Try
+                    System.Diagnostics.Process.Start(Path)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, "Open " & Path, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
 
             Case PEdit.AppAction.OutliningHideSelection
                 ' The selection start is moved just past the new node before it collapses, so the

@@ -342,6 +342,8 @@ done_with_selection:
 
     Private Sub UpdateToolbar()
 
+        toolBar.Visible = Globals.ShowToolBar
+        statusBar.Visible = Globals.ShowStatusBar
         If IsConnected Then
             ' The panic button is usable only while connected.
             robPanic.Enabled = True

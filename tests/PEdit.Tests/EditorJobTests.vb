@@ -104,22 +104,46 @@ Public Class EditorJobTests
     Public Sub SaveAsHtmlAndRtfPreviewSetupAndPrint()
         WithOpenFile(Sub(frm, answers, file)
                          Dim exe As String = Path.GetDirectoryName(Application.ExecutablePath)
-                         ' The export is then opened with Process.Start, which Mono 6.8 refuses for a document file
-                         ' ("Access denied") where Windows opens its viewer; the file is written before that.
-                         Record.Exception(Sub() frm.fileSaveAsHtmlMenuItem.PerformClick())
+                         ' Each export is then handed to a viewer; where none opens it (Mono 6.8 says "Access denied"),
+                         ' the editor says so and goes on.
+                         frm.fileSaveAsHtmlMenuItem.PerformClick()
                          Assert.Contains("<span style=""color: #0000FF"">Module</span>", System.IO.File.ReadAllText(Path.Combine(exe, "export.html")))
-                         Record.Exception(Sub() frm.fileSaveAsRtfMenuItem.PerformClick())
+                         frm.fileSaveAsRtfMenuItem.PerformClick()
                          Assert.StartsWith("{\rtf1", System.IO.File.ReadAllText(Path.Combine(exe, "export.rtf")))
+                         ' Each preview shows the page (white on the preview's grey), before and after a print.
+                         Dim previews As New List(Of Boolean)
+                         answers.OnDialog = Sub(f)
+                                                Dim preview As PrintPreviewControl = f.Controls.OfType(Of PrintPreviewControl)().FirstOrDefault()
+                                                If preview IsNot Nothing Then
+                                                    preview.Refresh()
+                                                    Using shot As New Bitmap(preview.Width, preview.Height), g As Graphics = Graphics.FromImage(shot)
+                                                        g.CopyFromScreen(preview.PointToScreen(Point.Empty), Point.Empty, preview.Size)
+                                                        previews.Add(Enumerable.Range(0, preview.Height).Any(Function(y) shot.GetPixel(preview.Width \ 2, y).ToArgb() = Color.White.ToArgb()))
+                                                    End Using
+                                                End If
+                                                f.DialogResult = DialogResult.OK
+                                            End Sub
                          frm.filePrintPreviewMenuItem.PerformClick()
                          frm.filePageSetupMenuItem.PerformClick()
                          Dim pages As Integer = 0
                          AddHandler EditorOf(frm).PrintSettings.PrintDocument.PrintPage, Sub() pages += 1
-                         answers.OnDialog = Sub(f) f.DialogResult = DialogResult.OK
+                         Dim jobs As Integer = PrintJobs()
                          frm.filePrintMenuItem.PerformClick()
                          Assert.Equal({"Page Setup", "Print"}, answers.Seen.Skip(answers.Seen.Count - 2))
                          Assert.Equal(1, pages)
+                         Assert.Equal(jobs + 1, PrintJobs())
+                         frm.filePrintPreviewMenuItem.PerformClick()
+                         Assert.Equal({True, True}, previews)
+                         Assert.Equal(jobs + 1, PrintJobs())
                      End Sub)
     End Sub
+
+    ' The jobs the printer has had (lpstat of CUPS).
+    Private Shared Function PrintJobs() As Integer
+        Using lpstat As Process = Process.Start(New ProcessStartInfo("lpstat", "-W all -o") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return lpstat.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
+        End Using
+    End Function
 
     <Fact>
     Public Sub EditingCommandsAndUndoRedoLists()
@@ -218,9 +242,12 @@ Public Class EditorJobTests
                                                 Dim d As dlgPreferences = CType(f, dlgPreferences)
                                                 d.txtLogFile.Text = "/tmp/pedit-com.log"
                                                 d.chkSoftEstop.Checked = Not d.chkSoftEstop.Checked
+                                                d.chkShowTool.Checked = False
+                                                d.chkShowStatus.Checked = False
                                                 d.btnApply.PerformClick()
                                             End Sub
                          frm.PreferecnesMenuItem.PerformClick()
+                         Assert.False(frm.toolBar.Visible OrElse frm.statusBar.Visible)
                          Dim saved As String = System.IO.File.ReadAllText(Globals.FilePreferences)
                          Assert.Contains("*logfilename,/tmp/pedit-com.log", saved)
                          Assert.Contains("*softestop," & Globals.SoftEstopActive.ToString(), saved)
@@ -229,11 +256,15 @@ Public Class EditorJobTests
                          ProjectModuleMain.LoadPreferences(Globals.FilePreferences)
                          Dim shown As String = Nothing
                          answers.OnDialog = Sub(f)
-                                                shown = CType(f, dlgPreferences).txtLogFile.Text
-                                                f.DialogResult = DialogResult.Cancel
+                                                Dim d As dlgPreferences = CType(f, dlgPreferences)
+                                                shown = d.txtLogFile.Text & " " & d.chkShowTool.Checked & d.chkShowStatus.Checked
+                                                d.chkShowTool.Checked = True
+                                                d.chkShowStatus.Checked = True
+                                                d.btnApply.PerformClick()
                                             End Sub
                          frm.PreferecnesMenuItem.PerformClick()
-                         Assert.Equal("/tmp/other.log", shown)
+                         Assert.Equal("/tmp/other.log FalseFalse", shown)
+                         Assert.True(frm.toolBar.Visible AndAlso frm.statusBar.Visible)
                      End Sub)
     End Sub
 
@@ -325,6 +356,10 @@ Public Class EditorJobTests
                          Dim location As TreeNode = tree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Location")
                          tree.SelectedNode = location.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text.StartsWith("Type"))
                          Assert.Equal("Description: 0 for Cartesian coordinates, 1 for joint angles.", w.Child.Controls.Find("lblDescription", True)(0).Text)
+                         ' Each class's members stand under that class, not under a member of the same name.
+                         Dim refFrame As TreeNode = tree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "RefFrame")
+                         Assert.Equal({"PalletIndex", "PalletMaxIndex", "PalletOrder", "PalletPitch", "Type"}, refFrame.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+                         Assert.Empty(location.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "RefFrame").Nodes)
                      End Sub)
     End Sub
 

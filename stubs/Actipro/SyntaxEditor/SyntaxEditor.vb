@@ -212,10 +212,14 @@ Namespace ActiproSoftware.SyntaxEditor
                     If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
                 End Using
             End If
+            ' A preview leaves its own controller on the document, so each print sets the printer's.
+            PrintSettings.PrintDocument.PrintController = New StandardPrintController
             PrintSettings.PrintDocument.Print()
         End Sub
 
         Public Sub PrintPreview()
+            ' With no controller on the document, each preview dialog hands it its own, fresh one.
+            PrintSettings.PrintDocument.PrintController = Nothing
             Using dlg As New PrintPreviewDialog With {.Document = PrintSettings.PrintDocument}
                 dlg.ShowDialog(Me)
             End Using
