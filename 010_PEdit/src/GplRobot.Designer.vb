@@ -116,7 +116,7 @@ Partial Class GplRobot
         Me.btnClear.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.btnClear.Location = New System.Drawing.Point(6, 101)
         Me.btnClear.Name = "btnClear"
-        Me.btnClear.Size = New System.Drawing.Size(72, 20)
+        Me.btnClear.Size = New System.Drawing.Size(72, 22)
         Me.btnClear.TabIndex = 8
         Me.btnClear.Text = "Clear"
         '
@@ -177,7 +177,7 @@ Partial Class GplRobot
         Me.btnDisable.BackColor = System.Drawing.SystemColors.Control
         Me.btnDisable.Location = New System.Drawing.Point(4, 27)
         Me.btnDisable.Name = "btnDisable"
-        Me.btnDisable.Size = New System.Drawing.Size(72, 20)
+        Me.btnDisable.Size = New System.Drawing.Size(72, 22)
         Me.btnDisable.TabIndex = 13
         Me.btnDisable.Text = "Disable"
         '
@@ -186,7 +186,7 @@ Partial Class GplRobot
         Me.btnHome.BackColor = System.Drawing.SystemColors.Control
         Me.btnHome.Location = New System.Drawing.Point(4, 5)
         Me.btnHome.Name = "btnHome"
-        Me.btnHome.Size = New System.Drawing.Size(72, 20)
+        Me.btnHome.Size = New System.Drawing.Size(72, 22)
         Me.btnHome.TabIndex = 12
         Me.btnHome.Text = "Home"
         '

@@ -407,10 +407,12 @@ Public Class GplController
     Private Function ShowThread(ByVal arg As String) As String
         Dim lines As New List(Of String)
         For Each t As GplThread In Targets(arg)
+            ' A thread that was stopped or has ended reads as NotRunning in the client.
+            Dim state As String = If(t.State = "idle", "notrunning", t.State)
             If arg.Length = 0 Then
-                lines.Add(t.Name & "," & t.State)
+                lines.Add(t.Name & "," & state)
             Else
-                lines.Add(t.Name & "," & t.State & "," & t.StatusCode & ",""" & t.StatusText & """," & t.Project & "," & t.Process & "," & t.ProcLine & "," & t.File & "," & t.Line)
+                lines.Add(t.Name & "," & state & "," & t.StatusCode & ",""" & t.StatusText & """," & t.Project & "," & t.Process & "," & t.ProcLine & "," & t.File & "," & t.Line)
             End If
         Next
         Return String.Join(vbCrLf, lines.ToArray())
@@ -515,7 +517,7 @@ Public Class GplController
                 End If
             Next
         ElseIf Regex.IsMatch(text, "^Console\.WriteLine\((.*)\)$", RegexOptions.IgnoreCase) Then
-            Dim output As String = Eval(t, Regex.Match(text, "^Console\.WriteLine\((.*)\)$", RegexOptions.IgnoreCase).Groups(1).Value)
+            Dim output As String = Eval(t, Regex.Match(text, "^Console\.WriteLine\((.*)\)$", RegexOptions.IgnoreCase).Groups(1).Value) & vbCrLf
             If t.Events Then SendEvent("<E>" & EventOutput & "," & t.Name & ",<L>" & output.Length & "</L>" & output & "</E>")
         ElseIf Regex.IsMatch(text, "^\w+\s*=") Then
             m = Regex.Match(text, "^(\w+)\s*=\s*(.*)$")
@@ -653,6 +655,8 @@ Public Class GplController
         Select Case parts(0).Trim.ToLower
             Case "-clear"
                 Errors.Clear()
+                ' The error event tells the editor's robot panel to read the log again.
+                SendEvent("<E>" & EventError & ",0,<STATUS>0,0</STATUS></E>")
                 Return ""
             Case ""
                 Dim count As Integer = CInt(Val(parts(1)))

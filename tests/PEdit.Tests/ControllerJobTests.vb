@@ -329,8 +329,11 @@ Public Class ControllerJobTests
                       Assert.Equal("Cjstep - Paused", frm.cbThreads.SelectedItem)
                       Assert.InRange(DebugLine(frm), 6, 8)
                       Debug(frm, frm.tbStop)
-                      WaitFor(Function() CStr(frm.cbThreads.SelectedItem) = "Cjstep - Idle")
-                      Assert.Equal("Cjstep - Idle", frm.cbThreads.SelectedItem)
+                      ' A stopped thread reads as NotRunning, which leaves its file editable with no current line.
+                      WaitFor(Function() CStr(frm.cbThreads.SelectedItem) = "Cjstep - NotRunning" AndAlso Not Editor(frm).Document.ReadOnly)
+                      Assert.Equal("Cjstep - NotRunning", frm.cbThreads.SelectedItem)
+                      Assert.False(Editor(frm).Document.ReadOnly)
+                      Assert.Equal(0, DebugLine(frm))
                   End Sub, "Cjstep")
     End Sub
 

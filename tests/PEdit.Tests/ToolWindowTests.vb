@@ -95,6 +95,15 @@ Public Class ToolWindowTests
         Return 0
     End Function
 
+    ' Whether the button's caption is drawn: dark pixels inside its border.
+    Private Shared Function ShowsCaption(ByVal b As Button) As Boolean
+        Application.DoEvents()
+        Using shot As New Bitmap(b.Width - 8, b.Height - 8), g As Graphics = Graphics.FromImage(shot)
+            g.CopyFromScreen(b.PointToScreen(New Point(4, 4)), Point.Empty, shot.Size)
+            Return Enumerable.Range(0, shot.Width * shot.Height).Any(Function(i) shot.GetPixel(i Mod shot.Width, i \ shot.Width).GetBrightness() < 0.4)
+        End Using
+    End Function
+
     Private Shared Function Cells(ByVal item As ListViewItem) As String()
         Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
     End Function
@@ -159,10 +168,14 @@ Public Class ToolWindowTests
         Connected(Sub(frm, answers)
                       frm.toolOutputMenuItem.PerformClick()
                       Dim output As RichTextBox = Window(Of GplOutput)(frm, "ControlOutput").reOutput
-                      Assert.Matches("^Attempting to connect to controller: 127\.0\.0\.1\r?\nConnected", output.Text)
+                      ' The program's output reaches Output while the Console tab is in front, and the text stays
+                      ' across tab switches; each WriteLine ends its line.
+                      frm.toolConsoleMenuItem.PerformClick()
                       GPLCOMM.SendCmd("Start Twoutput -event")
                       WaitFor(Function() output.Text.Contains("Hello 0"))
-                      Assert.Contains("Hello 0", output.Text)
+                      frm.toolOutputMenuItem.PerformClick()
+                      Assert.Matches("^Attempting to connect to controller: 127\.0\.0\.1\r?\nConnected", output.Text)
+                      Assert.Matches("Hello 0\r?\n", output.Text)
                   End Sub, "Twoutput")
     End Sub
 
@@ -176,6 +189,8 @@ Public Class ToolWindowTests
         Connected(Sub(frm, answers)
                       frm.toolRobotControlMenuItem.PerformClick()
                       Dim robot As GplRobot = Window(Of GplRobot)(frm, "ControlRobot")
+                      ' Laid out as designed: the message box ends above Clear, and the speed slider is inside the panel.
+                      Assert.True(robot.txtError.Bottom < robot.btnClear.Top AndAlso robot.pnlSpeed.Bottom <= robot.ClientSize.Height)
                       Assert.Equal("Off: switch on wait", robot.lblStatus.Text)
                       Assert.Equal("Enable", robot.btnDisable.Text)
                       robot.btnDisable.PerformClick()
@@ -193,8 +208,11 @@ Public Class ToolWindowTests
                       GPLCOMM.SendCmd("bogus")
                       WaitFor(Function() robot.txtError.Text.Contains("-201,*Unknown command*"))
                       Assert.Contains("-201,*Unknown command* ", robot.txtError.Text)
+                      Assert.True({robot.btnHome, robot.btnDisable, robot.btnClear}.All(AddressOf ShowsCaption))
                       robot.btnClear.PerformClick()
                       Assert.Equal("", GPLCOMM.SendCmd("ErrorLog ,10").objData)
+                      WaitFor(Function() robot.txtError.Text = "")
+                      Assert.Equal("", robot.txtError.Text)
                       robot.btnDisable.PerformClick()
                       WaitFor(Function() robot.btnDisable.Text = "Enable")
                       Assert.DoesNotContain(answers.Seen, Function(s) s.StartsWith("Error"))

@@ -111,12 +111,12 @@ Public Class CommunicationsTests
         Comm.ThreadBreak("Commtest")
         Assert.Equal(ThreadStatusObj.ThreadState.Paused, Comm.ThreadShow("Commtest").objThreadState)
         Comm.ThreadStop("Commtest")
-        Assert.Equal(ThreadStatusObj.ThreadState.Idle, Comm.ThreadShow("Commtest").objThreadState)
+        Assert.Equal(ThreadStatusObj.ThreadState.NotRunning, Comm.ThreadShow("Commtest").objThreadState)
         Comm.RunProject("Commtest")
         Comm.SoftEstop()
         Assert.Equal(ThreadStatusObj.ThreadState.ThreadError, Comm.ThreadShow("Commtest").objThreadState)
         Comm.ThreadStopAll()
-        Assert.Equal(ThreadStatusObj.ThreadState.Idle, Comm.ThreadShow("Commtest").objThreadState)
+        Assert.Equal(ThreadStatusObj.ThreadState.NotRunning, Comm.ThreadShow("Commtest").objThreadState)
     End Sub
 
     <Fact>

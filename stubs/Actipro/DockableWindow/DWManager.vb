@@ -289,6 +289,10 @@ Namespace ActiproSoftware.DockableWindow
 
             Friend Sub UpdateState()
                 Dim hasWindows As Boolean = Tabs.TabPages.Count > 0
+                ' For the same reason a panel first shows at the manager's size, not a hidden panel's default.
+                If hasWindows AndAlso Not Visible Then
+                    If Dock = DockStyle.Bottom Then Width = Parent.ClientSize.Width Else Height = Parent.ClientSize.Height
+                End If
                 Visible = hasWindows
                 splitter.Visible = hasWindows
                 UpdateCaption()

@@ -15,6 +15,9 @@ Namespace ActiproSoftware.DockableWindow
             Page.ImageIndex = imageIndex
             Page.Tag = Me
             If Not child Is Nothing Then
+                ' The page starts at the child's designed size: Mono keeps an anchored control's distances
+                ' from the last layout, so a child first squeezed into a default 200 x 100 page loses them.
+                Page.Size = child.Size
                 child.Dock = System.Windows.Forms.DockStyle.Fill
                 Page.Controls.Add(child)
             End If
@@ -91,10 +94,10 @@ Namespace ActiproSoftware.DockableWindow
             MyBase.New(manager, key, text, imageIndex, child)
         End Sub
 
-        ' A tool window is active while it is the shown tab of its panel.
+        ' A tool window is active while it is open, whether or not its tab is in front.
         Public ReadOnly Property Active() As Boolean
             Get
-                Return Shown AndAlso CType(Page.Parent, System.Windows.Forms.TabControl).SelectedTab Is Page
+                Return Shown
             End Get
         End Property
     End Class
