@@ -183,8 +183,13 @@ Public Class CommunicationsTests
         Dim log As ErrorObj = Comm.GetErrorMessages("", 10)
         Assert.Equal(1, log.objErrorNumber.Length)
         Assert.Equal("*Unknown command*", log.objErrorDescription(0))
+        ' The clear's error event is let in before the disconnect aborts the event thread, which Mono
+        ' can fail to do while the thread is taking an event in.
+        Dim errorEvent As Boolean = False
+        AddHandler Comm.OnGplEvents, Sub(e) errorEvent = errorEvent OrElse e.EventCode = 2
         Comm.GetErrorMessages("-clear", -1)
         Assert.Null(Comm.GetErrorMessages("", 10).objErrorDate)
+        WaitFor(Function() errorEvent)
     End Sub
 
     <Fact>
@@ -197,7 +202,7 @@ Public Class CommunicationsTests
             StartProject(False)
             ' The editor's numbering: 1 thread state, 3 output.
             Assert.True(WaitFor(Function() seen.Exists(Function(e) e.EventCode = 1 AndAlso e.EventThread = "Commtest")))
-            Assert.True(WaitFor(Function() seen.Exists(Function(e) e.EventCode = 3 AndAlso e.EventData = "Count 1")))
+            Assert.True(WaitFor(Function() seen.Exists(Function(e) e.EventCode = 3 AndAlso e.EventData = "Count 1" & vbCrLf)))
         Finally
             RemoveHandler Comm.OnGplEvents, handler
         End Try
