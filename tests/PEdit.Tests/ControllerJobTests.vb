@@ -152,7 +152,7 @@ Public Class ControllerJobTests
     End Function
 
     ' The one-based line of the current-line (debug) indicator in the active editor, 0 without one.
-    Private Shared Function DebugLine(ByVal frm As pEdit) As Integer
+    Friend Shared Function DebugLine(ByVal frm As pEdit) As Integer
         Dim ed As SyntaxEditor = Editor(frm)
         For i As Integer = 0 To ed.Document.Lines.Count - 1
             If ed.Document.Lines(i).Indicators.Contains("debug") Then Return i + 1

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports PEdit
+Imports PEdit.Tests.ControllerJobTests
 Imports TcpGplEdit
 Imports Xunit
 
@@ -67,33 +68,12 @@ Public Class ToolWindowTests
         Return CType(frm.DWM.ToolWindows.First(Function(w) w.Key = key).Child, T)
     End Function
 
-    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
-        c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, New Object() {e})
-    End Sub
-
     ' A mouse click on the node, as the tree's MouseDown and Click handlers see it.
     Private Shared Sub ClickNode(ByVal tree As TreeView, ByVal node As TreeNode)
         Dim at As Point = node.Bounds.Location + New Size(2, 2)
         Raise(tree, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0))
         Raise(tree, "OnClick", EventArgs.Empty)
     End Sub
-
-    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 5)
-        Dim until As Date = Now.AddSeconds(seconds)
-        Do Until done() OrElse Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
-    ' The one-based line of the current-line indicator in the active editor, 0 without one.
-    Private Shared Function DebugLine(ByVal frm As pEdit) As Integer
-        Dim lines = CType(frm.DWM.ActiveDocument.Child, GEdit).SyntaxEditor1.Document.Lines
-        For i As Integer = 0 To lines.Count - 1
-            If lines(i).Indicators.Contains("debug") Then Return i + 1
-        Next
-        Return 0
-    End Function
 
     ' Whether the button's caption is drawn: dark pixels inside its border.
     Private Shared Function ShowsCaption(ByVal b As Button) As Boolean

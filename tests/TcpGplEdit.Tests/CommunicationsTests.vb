@@ -186,10 +186,12 @@ Public Class CommunicationsTests
         ' The clear's error event is let in before the disconnect aborts the event thread, which Mono
         ' can fail to do while the thread is taking an event in.
         Dim errorEvent As Boolean = False
-        AddHandler Comm.OnGplEvents, Sub(e) errorEvent = errorEvent OrElse e.EventCode = 2
+        Dim handler As OnGplEventsEventHandler = Sub(e) errorEvent = errorEvent OrElse e.EventCode = 2
+        AddHandler Comm.OnGplEvents, handler
         Comm.GetErrorMessages("-clear", -1)
         Assert.Null(Comm.GetErrorMessages("", 10).objErrorDate)
         WaitFor(Function() errorEvent)
+        RemoveHandler Comm.OnGplEvents, handler
     End Sub
 
     <Fact>
