@@ -63,6 +63,9 @@ Public Class StartupTests
         main.SetApartmentState(ApartmentState.STA)
         main.Start()
         main.Join()
+        ' The closed editor's clients (its FTP session among them) are finalized now, not during the next run.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         If failure IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
         Return answers
     End Function
