@@ -364,7 +364,9 @@ Public Class ControllerJobTests
         Connected(Sub(frm, answers)
                       StartWithBreak(frm, "Cjeval")
                       Debug(frm, frm.tbStepOver)
+                      WaitFor(Function() DebugLine(frm) = 4)
                       Debug(frm, frm.tbStepOver)
+                      WaitFor(Function() DebugLine(frm) = 5)
                       Dim g As GEdit = CType(frm.DWM.ActiveDocument.Child, GEdit)
                       Dim at As Integer = Program.IndexOf("count = 5")
                       g.SyntaxEditor1.Controls.OfType(Of RichTextBox)().First().Select(at, 5)
@@ -380,6 +382,7 @@ Public Class ControllerJobTests
         Connected(Sub(frm, answers)
                       StartWithBreak(frm, "Cjdrop")
                       Debug(frm, frm.tbStepOver)
+                      WaitFor(Function() DebugLine(frm) = 4)
                       frm.DWM.ActiveDocument.Close()
                       Raise(frm.cbThreads, "OnDropDown", EventArgs.Empty)
                       frm.cbThreads.SelectedItem = "Cjdrop - Paused"
