@@ -33,9 +33,14 @@ Public Class EditorJobTests
         Dim b As RichTextBox = ed.Controls.OfType(Of RichTextBox)().First()
         Dim tip As Label = ed.Controls.OfType(Of Label)().Single()
         Dim p As Point = b.GetPositionFromCharIndex(offset)
-        ControllerJobTests.Raise(b, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X + 2, p.Y + 2, 0))
-        ControllerJobTests.WaitFor(Function() tip.Visible, 2)
-        Return If(tip.Visible, tip.Text, "")
+        ' A window shown or hidden over the X pointer sends the box a late MouseLeave that stops the hover;
+        ' the mouse then moves by a pixel and rests again, as a user's would.
+        For x As Integer = 2 To 4
+            ControllerJobTests.Raise(b, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X + x, p.Y + 2, 0))
+            ControllerJobTests.WaitFor(Function() tip.Visible, 2)
+            If tip.Visible Then Return tip.Text
+        Next
+        Return ""
     End Function
 
     ' Opens a drop-down list of the toolbar as its button does.
