@@ -33,7 +33,7 @@ Public Class EditorJobTests
         Dim b As RichTextBox = ed.Controls.OfType(Of RichTextBox)().First()
         Dim tip As Label = ed.Controls.OfType(Of Label)().Single()
         Dim p As Point = b.GetPositionFromCharIndex(offset)
-        ' A window shown or hidden over the X pointer sends the box a late MouseLeave that stops the hover;
+        ' A window shown or hidden over the X pointer can send the box a late MouseLeave that stops the hover;
         ' the mouse then moves by a pixel and rests again, as a user's would.
         For x As Integer = 2 To 4
             ControllerJobTests.Raise(b, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X + x, p.Y + 2, 0))
