@@ -142,7 +142,7 @@ Namespace ActiproSoftware.DockableWindow
             For Each side As DockStyle In sides
                 For Each page As TabPage In panels(side).Tabs.TabPages
                     Dim tw As DWToolWindow = CType(page.Tag, DWToolWindow)
-                    text.AppendLine(LayoutLine(tw, IIf(tw.Active, "Selected", "Shown")))
+                    text.AppendLine(LayoutLine(tw, IIf(page Is panels(side).Tabs.SelectedTab, "Selected", "Shown")))
                 Next
             Next
             For Each tw As DWToolWindow In m_ToolWindows
