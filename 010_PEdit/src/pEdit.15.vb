@@ -464,6 +464,17 @@ NextToken:
 	Private Sub pEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Dim Path As String
 
+		' A stored width of 300 or less, including 0 when none was saved, falls back to both
+		' default dimensions. The stored height is used as is, without any check.
+		If Globals.WinLastWidth > 300 Then
+			Me.Width = Globals.WinLastWidth
+			Me.Height = Globals.WinLastHeight
+		Else
+			Me.Width = Globals.WinDefWidth
+			Me.Height = Globals.WinDefHeight
+		End If
+		Globals.WinIgnoreSize = False
+
 		If Not SplashForm Is Nothing Then SplashForm.Owner = Me
 		TimerSplash.Enabled = True
 

@@ -46,18 +46,9 @@ Partial Public Class pEdit
         ProjectModuleMain.LoadPreferences(Globals.FilePreferences)
         '''''''''''''''''''''''''''''''
         'Set Window Dimensions
+        ' The size is applied in pEdit_Load, once the form has scaled itself to the font; until then
+        ' WinIgnoreSize keeps that scaling from replacing the stored size.
         Globals.WinIgnoreSize = True
-        ' A stored width of 300 or less, including 0 when none was saved, falls back to both
-        ' default dimensions. The stored height is used as is, without any check.
-        If Globals.WinLastWidth > 300 Then
-            Me.Width = Globals.WinLastWidth
-            Me.Height = Globals.WinLastHeight
-        Else
-            Me.Width = Globals.WinDefWidth
-            Me.Height = Globals.WinDefHeight
-        End If
-        ' WinIgnoreSize is True only while this constructor applies the stored or default size.
-        Globals.WinIgnoreSize = False
         ' This is set after LoadPreferences so that message logging follows the loaded setting.
         Globals.GPLCOMM.EnableMessageLogging = Globals.LogComEnabled
         '''''''''''''''''''''''''''''''

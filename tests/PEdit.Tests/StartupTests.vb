@@ -10,12 +10,12 @@ Public Class StartupTests
     ' answers made there for the dialogs it shows. Once the main window is up and its start (the licence
     ' check and the connect prompt) is over, hands the window and the answers to use, then closes the
     ' window, which ends Main. Returns the answers, whose Seen lists the dialogs of the whole run.
-    Friend Shared Function RunMain(ByVal answer As DialogResult, ByVal use As Action(Of pEdit, ModalAnswerer), Optional ByVal keepLayout As Boolean = False) As ModalAnswerer
+    Friend Shared Function RunMain(ByVal answer As DialogResult, ByVal use As Action(Of pEdit, ModalAnswerer), Optional ByVal keepSaved As Boolean = False) As ModalAnswerer
         ' The program reads its data files from the working folder, as when started in its own folder;
-        ' each run starts as a fresh install, without the preferences and (unless kept) the layout a run before saved.
+        ' each run starts as a fresh install, without (unless kept) the preferences and the layout a run before saved.
         Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
-        File.Delete("Preferences.gpr")
-        If Not keepLayout Then File.Delete(Path.Combine("layouts", "last.lyt"))
+        If Not keepSaved Then File.Delete("Preferences.gpr")
+        If Not keepSaved Then File.Delete(Path.Combine("layouts", "last.lyt"))
         Dim answers As ModalAnswerer = Nothing
         Dim failure As Exception = Nothing
         Dim main As New Thread(Sub()
@@ -95,9 +95,21 @@ Public Class StartupTests
         StoreTrialStart(Now.AddDays(-2))
         RunMain(DialogResult.No, Sub(frm, a) frm.viewObjectbrowser.PerformClick())
         Dim front As New List(Of String)
-        RunMain(DialogResult.No, Sub(frm, a) front.AddRange(From w In frm.DWM.ToolWindows Where w.Child.Visible Select w.Text), keepLayout:=True)
+        RunMain(DialogResult.No, Sub(frm, a) front.AddRange(From w In frm.DWM.ToolWindows Where w.Child.Visible Select w.Text), keepSaved:=True)
         front.Sort()
         Assert.Equal({"GPL Object Browser", "GPL Output", "Project Manager"}, front)
+    End Sub
+
+    <Fact>
+    Public Sub TheWindowComesUpAtTheSizeStoredAtTheLastExit()
+        StoreTrialStart(Now.AddDays(-2))
+        Dim preferences As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Preferences.gpr")
+        File.WriteAllText(preferences, "*winwidth,1000" & vbCrLf & "*winheight,700" & vbCrLf)
+        RunMain(DialogResult.No, Sub(frm, a) Return, keepSaved:=True)
+        RunMain(DialogResult.No, Sub(frm, a) Return, keepSaved:=True)
+        Dim saved As String() = File.ReadAllLines(preferences)
+        Assert.Contains("*winwidth,1000", saved)
+        Assert.Contains("*winheight,700", saved)
     End Sub
 
     <Fact>
