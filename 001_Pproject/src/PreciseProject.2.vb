@@ -542,6 +542,7 @@ Partial Public Class PreciseProject
                 Return sSrc
 
             Case Resource.PFileMemory, Resource.CFileMemory
+                If MyNode.Parent Is Nothing Then Return MemProjectPath & MyNode.Text
                 sName = MyNode.Parent.Text
                 sSrc = MemProjectPath & sName & "/" & MyNode.Text
                 Return sSrc
