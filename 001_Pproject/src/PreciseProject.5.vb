@@ -445,7 +445,7 @@ Partial Public Class PreciseProject
             tbProperties.Enabled = False
             tbSaveMemory.Enabled = False
             tbRefresh.Enabled = True
-            FileSelectProject.Enabled = True
+            FileSelectProject.Enabled = False
 
         Else
             Select Case cNode.Tag
