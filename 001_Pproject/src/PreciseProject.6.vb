@@ -135,8 +135,8 @@ Partial Public Class PreciseProject
 
     Private Sub tvProjects_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvProjects.ItemDrag
         If isCopyActive Then Exit Sub
-        ' Top-level nodes have no parent, so when one is selected no drag starts.
-        If tvProjects.SelectedNode.Parent Is Nothing Then Exit Sub
+        ' Top-level nodes have no parent, so when one is dragged no drag starts.
+        If CType(e.Item, TreeNode).Parent Is Nothing Then Exit Sub
         Me.DoDragDrop(e.Item, DragDropEffects.Copy)
     End Sub
     Private Sub GetFormats2(ByVal e As System.Windows.Forms.DragEventArgs)
@@ -173,6 +173,10 @@ Partial Public Class PreciseProject
             targetNODE = CType(sender, TreeView).GetNodeAt(p)
             If e.Data.GetDataPresent("System.Windows.Forms.TreeNode") Then
                 sourceNODE = e.Data.GetData("System.Windows.Forms.TreeNode")
+                If targetNODE Is Nothing Then
+                    e.Effect = DragDropEffects.None
+                    Exit Sub
+                End If
                 targetNODEResource = targetNODE.Tag
                 sourceNODEResource = sourceNODE.Tag
                 ' A project can be copied onto the PC root, remote flash or remote memory. A
@@ -195,6 +199,10 @@ Partial Public Class PreciseProject
             'screen to client
             Dim p As Point = CType(sender, TreeView).PointToClient(New Point(e.X, e.Y))
             targetNODE = CType(sender, TreeView).GetNodeAt(p)
+            If targetNODE Is Nothing Then
+                e.Effect = DragDropEffects.None
+                Exit Sub
+            End If
             targetNODEResource = targetNODE.Tag
             ' Dropped files are accepted only on the PC root or a local project, because the drop
             ' handler imports them into the PC.

@@ -89,6 +89,8 @@ Public Class ProjectJobTests
             p.MakeProject(p.PcPath & "Ppdrag")
             p.Made(Path.Combine(Flash, "Ppdrag"))
             p.Activate()
+            ' On its way the drag passes the empty part of the tree, where nothing can be dropped.
+            Assert.Equal(DragDropEffects.None, p.DragOver("PC Local/Ppdrag", "tvProjects", Nothing).Effect)
             p.DragDrop("PC Local/Ppdrag", "tvProjects", "GPL Flash")
             Assert.Equal(File.ReadAllLines(p.PcPath & "Ppdrag/Main.gpl"), File.ReadAllLines(Path.Combine(Flash, "Ppdrag/Main.gpl")))
             Assert.True(File.Exists(Path.Combine(Flash, "Ppdrag/Project.gpr")))

@@ -118,6 +118,15 @@ Public Class ProjectPanel
 
     ' Drags a project node and drops it on a node of a tree (Nothing: the empty part of the tree).
     Public Sub DragDrop(ByVal source As String, ByVal tree As String, ByVal target As String)
+        Dim e As DragEventArgs = DragOver(source, tree, target)
+        Assert.Equal(DragDropEffects.Copy, e.Effect)
+        Raise(Member(Of TreeView)(tree), "OnDragDrop", e)
+        Pump()
+    End Sub
+
+    ' Drags a project node over a node of a tree (Nothing: the empty part of the tree), and hands on
+    ' the drag with the effect that the tree offers there.
+    Public Function DragOver(ByVal source As String, ByVal tree As String, ByVal target As String) As DragEventArgs
         Click(source)
         Dim tv As TreeView = Member(Of TreeView)(tree)
         Dim p As Point = tv.PointToScreen(New Point(5, tv.Height - 5))
@@ -127,10 +136,8 @@ Public Class ProjectPanel
         End If
         Dim e As New DragEventArgs(New DataObject(Node(source)), 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.Copy)
         Raise(tv, "OnDragOver", e)
-        Assert.Equal(DragDropEffects.Copy, e.Effect)
-        Raise(tv, "OnDragDrop", e)
-        Pump()
-    End Sub
+        Return e
+    End Function
 
     Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
         GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e})
