@@ -144,6 +144,7 @@ Module ProjectModuleMain
     Public Function AddComponent(ByVal mode As Resource, ByVal ProjectPath As String, ByVal ProjectFile As String, ByVal ProjectFolder As String, ByVal NewComponent As String) As Boolean
         Dim ComponentList(0) As String
         ComponentList = GetComponentList(mode, ProjectPath)
+        If ComponentList Is Nothing Then Return False
 
         ' Make sure the component name doesn't already exist
         Dim compName As String
@@ -187,17 +188,18 @@ Module ProjectModuleMain
                 Path = FldProjectPath + parentName + "/"
             Case Resource.PClocal, Resource.PFileLocal, Resource.CFileLocal
                 Path = PCProjectPath + parentName + "\"
-            Case Resource.PFileMemory, Resource.CFileMemory
+            Case Resource.RemoteMemory, Resource.PFileMemory, Resource.CFileMemory
                 Path = MemProjectPath + parentName + "/"
         End Select
 
 
         Dim ComponentList(0) As String
         ComponentList = GetComponentList(mode, Path)
+        If ComponentList Is Nothing Then Return False
 
         Dim index As Integer
         For index = 0 To (ComponentList.Length - 1)
-            If Not ComponentList Is Nothing Then
+            If Not ComponentList(index) Is Nothing Then
                 If ComponentList(index).ToLower = cNode.Text.ToLower Then
                     ' Entries are cleared to Nothing rather than removed, and EncodeProjectStream
                     ' skips Nothing entries. Every case-insensitive match is cleared.
@@ -320,6 +322,7 @@ Module ProjectModuleMain
             folderList = System.IO.Directory.GetFiles(Path, WildCard)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Directory Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return folderList
         End Try
 
         ' Strip path off files
@@ -372,6 +375,7 @@ RetryOperation:
 
             Dim dirInfo As New ArrayList
             results = GetFTPDirectories(Path)
+            If results Is Nothing Then Exit Function
 
             Dim cEntry As pDirEntry
             ReDim proFiles(0)
@@ -622,7 +626,7 @@ RetryOperation:
         If Er.Number = 5 Then
             isConnected = False
             Dim errMsg As String = "You connection to the controller has timmed out." + vbCrLf
-            errMsg = "Would you like to re-connect to the controller?"
+            errMsg += "Would you like to re-connect to the controller?"
             Select Case MessageBox.Show(errMsg, "Connection Timeout", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 Case DialogResult.Yes
                     ' eRetry becomes True on Yes even if connect fails, so the caller's next
@@ -699,7 +703,7 @@ RetryOperation:
             Next
             Return dirEntries
         Catch e As Exception
-
+            MessageBox.Show(e.Message, "Communication Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
 
@@ -754,8 +758,7 @@ RetryOperation:
 
             Catch ex As FTPException
                 ' Reply 550 is retried for up to three attempts, 750 ms apart, and the third
-                ' failure is rethrown. Any other FTP reply ends the loop and returns an empty
-                ' string.
+                ' failure is rethrown. Any other FTP reply is rethrown at once.
                 If ex.ReplyCode = 550 Then
                     RetryCount += 1
                     If RetryCount < 3 Then
@@ -764,7 +767,7 @@ RetryOperation:
                         Throw ex
                     End If
                 Else
-                    Exit Do
+                    Throw ex
                 End If
             Catch ex As Exception
 
@@ -795,7 +798,7 @@ RetryOperation:
                     Return True
                 Case Resource.RemoteMemory, Resource.PFileMemory, Resource.CFileMemory
                     FtpRemoveFile(fileName, False)
-                    Return False
+                    Return True
             End Select
         Catch ex As Exception
             Return False
@@ -965,11 +968,14 @@ RetryOperation:
                 newGPLfile.WriteLine(FileData)
                 newGPLfile.Close()
 
+                ftp.Login(userName, userPassword)
+                ftp.ConnectMode = FTPConnectMode.PASV
+                ftp.TransferType = FTPTransferType.BINARY
                 ftp.Put("gpl.tmp", file)
             Catch ex As FTPException
                 newGPLfile.Close()
-                ' Reply 550 is retried for up to three attempts, 750 ms apart, and after the third
-                ' the method gives up without a message. Other FTP replies ask the user whether to
+                ' Reply 550 is retried for up to three attempts, 750 ms apart, and the third
+                ' failure is rethrown to the caller. Other FTP replies ask the user whether to
                 ' retry after a 1 second pause.
                 If ex.ReplyCode = 550 Then
                     RetryCount += 1
@@ -977,6 +983,8 @@ RetryOperation:
                         Console.WriteLine("FtpPutFile: Retry")
                         System.Threading.Thread.Sleep(750)
                         Continue Do
+                    Else
+                        Throw ex
                     End If
                 Else
                     If MessageBox.Show(ex.Message & " :" & ex.ReplyCode & vbCrLf & "Retry Operation ?", "File Transfer Error", MessageBoxButtons.YesNo, MessageBoxIcon.Error) = DialogResult.Yes Then
@@ -987,7 +995,7 @@ RetryOperation:
                 End If
                 RetryCount = 0
             Catch ex As Exception
-                newGPLfile.Close()
+                If Not newGPLfile Is Nothing Then newGPLfile.Close()
                 Dim retry As Boolean = False
                 CheckForTimeout(Err, retry)
                 If retry Then
@@ -1003,8 +1011,8 @@ RetryOperation:
                     End If
                 End If
             End Try
-            ' Reached after a successful Put or when no retry is chosen. Errors are reported in
-            ' dialogs here, not thrown to the caller.
+            ' Reached after a successful Put or when no retry is chosen. Apart from a repeated 550
+            ' reply, errors are reported in dialogs here, not thrown to the caller.
             Exit Do
         Loop
     End Sub
