@@ -144,9 +144,9 @@ Partial Public Class dlgAddProject
 
     Private Sub txtProjectName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtProjectName.KeyPress
         Console.WriteLine(e.KeyChar)
-        ' AppendText adds the underscore at the end of the text, not at the caret.
+        ' SelectedText puts the underscore at the caret, in place of any selected text.
         If e.KeyChar = " " Then
-            txtProjectName.AppendText("_")
+            txtProjectName.SelectedText = "_"
             e.Handled = True
         End If
         ' Marking the key handled keeps the character out of the box.
