@@ -27,6 +27,7 @@ Public Class Precise2dGraph
     Public Yticks As Integer        ' No. of Graduations in Y Axis
     Public LValues() As Single      ' X Axis Values
     Public gValues() As Single      ' Y Axis Values
+    Private LabelFont As New Font("Verdana", 8)    ' Font used for axis labels
 
 
     ' --------------- Public Procedures --------------- '
@@ -46,6 +47,7 @@ Public Class Precise2dGraph
 
     Public Sub gplDrawGraph(ByVal LabelValues() As Single, ByVal Values() As Single)
         ' Draw Graph frame
+        If Not eGraphics Is Nothing Then eGraphics.Dispose()
         eGraphics = pGraphics.CreateGraphics
         ' Only this path clears the panel; OnPaint redraws over what is already there.
         eGraphics.Clear(Color.WhiteSmoke)
@@ -60,6 +62,17 @@ Public Class Precise2dGraph
     Private Sub InitControl()
         ' Initialises the graph
         eGraphics = pGraphics.CreateGraphics()
+        AddHandler pGraphics.Paint, AddressOf PanelPaint
+        AddHandler Me.Disposed, AddressOf ReleaseDrawing
+    End Sub
+
+    Private Sub PanelPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+        gplRefresh()
+    End Sub
+
+    Private Sub ReleaseDrawing(ByVal sender As Object, ByVal e As EventArgs)
+        If Not eGraphics Is Nothing Then eGraphics.Dispose()
+        LabelFont.Dispose()
     End Sub
 
 
@@ -166,8 +179,8 @@ Public Class Precise2dGraph
                                                 Gbase + XTickPos, BaseLine + TickHt)
                     ' "##.##" drops the zero before the point, so 0.5 shows as ".5".
                     MinDFormat = Format(Labels(i), "##.##")
-                    eGraphics.DrawString(MinDFormat, New Font("Verdana", 8), _
-                                    New SolidBrush(Color.Blue), Gbase + XTickPos - 8, _
+                    eGraphics.DrawString(MinDFormat, LabelFont, _
+                                    Brushes.Blue, Gbase + XTickPos - 8, _
                                     BaseLine + TickHt - 1)
                     LastTick = i
                 End If
@@ -176,8 +189,8 @@ Public Class Precise2dGraph
                 eGraphics.DrawLine(Pens.Black, Gbase + XTickPos, BaseLine, _
                                             Gbase + XTickPos, BaseLine + TickHt)
                 MinDFormat = Format(Labels(i), "#0.##")
-                eGraphics.DrawString(MinDFormat, New Font("Verdana", 8), _
-                                    New SolidBrush(Color.Blue), Gbase + XTickPos - 8, _
+                eGraphics.DrawString(MinDFormat, LabelFont, _
+                                    Brushes.Blue, Gbase + XTickPos - 8, _
                                     BaseLine + TickHt - 1)
                 LastTick = i
             End If
@@ -201,21 +214,21 @@ Public Class Precise2dGraph
 
         ' Find Max Value
         Dim Temp As Single = 0
-        ' This uses the largest magnitude, while DrawValues scales to the largest signed value;
-        ' they match only when that magnitude is positive.
+        ' This uses the largest signed value, the same maximum DrawValues scales to.
         For j = 0 To Values.Length - 1
-            If Math.Abs(Values(j)) > Temp Then Temp = Math.Abs(Values(j))
+            If Values(j) > Temp Then Temp = Values(j)
         Next j
 
         ' Draw Verticle Label
-        eGraphics.DrawString(Format(Temp, "#0.##"), New Font("Verdana", 8), _
-                            New SolidBrush(Color.Blue), Gbase - 20, TopLine)
+        eGraphics.DrawString(Format(Temp, "#0.##"), LabelFont, _
+                            Brushes.Blue, Gbase - 20, TopLine)
 
     End Sub
 
     ' --------------- OnPaint Event --------------- '
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaint(e)
         gplRefresh()
 
     End Sub
