@@ -43,8 +43,11 @@ Public Class VerticleLabel
         ' toward the top.
         Dim nOffset As Integer = value.Length * 7
 
-        gr.DrawString(value, New Font("Verdana", 8), New SolidBrush(Color.Blue), (0 - nOffset), 5)
+        Using fnt As New Font("Verdana", 8), br As New SolidBrush(Color.Blue)
+            gr.DrawString(value, fnt, br, (0 - nOffset), 5)
+        End Using
         gr.ResetTransform()
+        gr.Dispose()
 
     End Sub
 
