@@ -18,7 +18,7 @@ Public Class ObjectBrowser
 
     Private Sub OpenLink()
         Dim startPage As String
-        Dim frm As New Form
+        Dim frm As Control = tvObjects
         Dim hpnav As System.Windows.Forms.HelpNavigator
         Dim ShowDefaultMessage As Boolean = False
         Dim ErrorMessage As String = "Direct help for this item does not exist.  " & _
@@ -91,6 +91,7 @@ Public Class ObjectBrowser
             lblDescription.Text = ""
             lblMember.Text = ""
             lblDisplay.Text = ""
+            lblLinkHelp.Tag = Nothing
         End If
 
     End Sub
@@ -115,7 +116,7 @@ Public Class ObjectBrowser
 
     Public Sub GPLOpenHelp()
         Dim startPage As String
-        Dim frm As New Form
+        Dim frm As Control = tvObjects
         Dim hpnav As System.Windows.Forms.HelpNavigator
 
         startPage = "root\welcome.htm"
