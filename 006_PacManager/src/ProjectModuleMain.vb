@@ -250,6 +250,9 @@ Module ProjectModuleMain
             Dim dirObjects As New ArrayList()
 
             DirList = GetFTPDirectories(Path)
+            If DirList Is Nothing Then
+                Exit Function
+            End If
             ' With no matching entries the result is a one-element array holding Nothing, not an
             ' empty array.
             Dim objReturn(0) As String
@@ -450,6 +453,7 @@ Module ProjectModuleMain
             Next entry
             GetFTPDirectories = dirObjects
         Catch objE As Exception
+            MessageBox.Show(objE.Message, "Directory Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
 
@@ -474,8 +478,8 @@ Module ProjectModuleMain
         dirEntryToArray = arr
     End Function
     ''' <summary>
-    ''' Returns the file text without trailing CR/LF, or "" when the transfer fails for a reason
-    ''' other than reply 550.
+    ''' Returns the file text without trailing CR/LF, or "" when the transfer fails with an error
+    ''' that is not an FTP reply. FTP replies are thrown, reply 550 after the third try.
     ''' </summary>
     Public Function FtpGetFile(ByVal FilePath As String) As String
         Dim FData As String = ""
@@ -501,8 +505,8 @@ Module ProjectModuleMain
                 FData = FData.TrimEnd(ControlChars.CrLf)
                 Return FData
             Catch objE As FTPException
-                ' Reply 550 is tried three times in all, with 750 ms between tries. The third is
-                ' rethrown to the caller.
+                ' Reply 550 is tried three times in all, with 750 ms between tries. The third, and
+                ' any other reply, is rethrown to the caller.
                 If objE.ReplyCode = 550 Then
                     iRetry += 1
                     If iRetry < 3 Then
@@ -511,7 +515,7 @@ Module ProjectModuleMain
                         Throw objE
                     End If
                 Else
-                    Exit Do
+                    Throw objE
                 End If
             Catch objE As System.Exception
                 Dim eRetry As Boolean = False
@@ -670,26 +674,29 @@ Module ProjectModuleMain
 
         Do
             Try
-                ' FilePath must end with a separator because it is joined to FileName directly. No
-                ' login is done here, so the session must already be logged in.
+                ' FilePath must end with a separator because it is joined to FileName directly.
                 Fname = FilePath & FileName
                 objFile = File.CreateText("gpl.tmp")
                 FileData = FileData.TrimEnd(ControlChars.CrLf)
                 ' After trimming, WriteLine adds exactly one line ending.
                 objFile.WriteLine(FileData)
                 objFile.Close()
+                ftp.Login(userName, userPassword)
+                ftp.ConnectMode = FtpConnectMode.PASV
+                ftp.TransferType = FtpTransferType.BINARY
                 ftp.Put("gpl.tmp", Fname)
                 Exit Do
             Catch ftpE As FTPException
                 objFile.Close()
-                ' Reply 550 is tried three times in all. After the third, the upload gives up with
-                ' no message and no exception.
+                ' Reply 550 is tried three times in all. The third is rethrown to the caller.
                 If ftpE.ReplyCode = 550 Then
                     iRetry += 1
                     If iRetry < 3 Then
                         Console.WriteLine("FtpPutFile: Retry")
                         System.Threading.Thread.Sleep(750)
                         Continue Do
+                    Else
+                        Throw ftpE
                     End If
                 Else
 
@@ -708,7 +715,9 @@ Module ProjectModuleMain
                 iRetry = 0
                 Exit Do
             Catch objE As Exception
-                objFile.Close()
+                If Not objFile Is Nothing Then
+                    objFile.Close()
+                End If
                 Dim eRetry As Boolean = False
                 CheckForTimeout(Err, eRetry)
                 If eRetry Then
