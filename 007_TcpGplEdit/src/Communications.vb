@@ -113,6 +113,12 @@ Public Class Communications
             ' The state is reset so IPAddress and PortAddress report empty and a later Connect
             ' tries again from scratch.
             isConnected = False
+            EventTimer.Enabled = False
+            If Not Client Is Nothing Then
+                Client.GplClearConnection()
+                Client.Close()
+                Client = Nothing
+            End If
             LastIPAddress = ""
             LastPort = ""
             Throw err
@@ -337,11 +343,13 @@ Public Class Communications
             Console.WriteLine(se.ErrorCode)
             DisConnect()
             RaiseEvent GplCommError()
+            Exit Sub
         Catch err As Exception
             DataID.objStatusCode = -999
             DataID.objStatusDesc = err.Message
             DisConnect()
             RaiseEvent GplCommError()
+            Exit Sub
         End Try
         retData = New MessageObj
         retData = ReadMessageObject()
@@ -562,6 +570,7 @@ Public Class Communications
         Catch err As Exception
             DisConnect()
             RaiseEvent GplCommError()
+            Throw err
         End Try
 
     End Function
@@ -638,6 +647,7 @@ Public Class Communications
         Catch err As Exception
             DisConnect()
             RaiseEvent GplCommError()
+            Throw err
         End Try
 
     End Function
@@ -890,7 +900,7 @@ Public Class Communications
         Next
         ' A named thread with enough fields is read by position using TMess. An empty name, or a
         ' short reply, is read as a list of name and state pairs.
-        If ThreadName.Length > 0 And strArr.Length >= 8 Then
+        If ThreadName.Length > 0 And strArr.Length >= 9 Then
             retThread.objThreadName = strArr(CType(TMess.ThreadName, Integer))
             ' A state word that names no state leaves objThreadState at its default, Idle.
             lcStt = strArr(CType(TMess.ThreadState, Integer)).ToLower
@@ -1439,7 +1449,7 @@ Public Class Communications
                 ' set only here, so it means the reply was framed and parsed, not that the command
                 ' succeeded.
                 statParams = tmpStr.Split(","c)
-                If statParams.Length > 0 Then
+                If statParams.Length > 1 Then
                     retMessage.objStatusCode = CInt(statParams(0))
                     retMessage.objStatusDesc = statParams(1).Trim(""""c)
                     retMessage.objValid = True
