@@ -114,8 +114,14 @@ Public Class EventClientClass
                                 ' message can span several lines.
                                 Do
                                     StrTmp = RdEventStrm.ReadLine()
+                                    If StrTmp Is Nothing Then Exit Do
                                     Temp &= vbCrLf & StrTmp
                                 Loop Until InStr(StrTmp.ToLower(), "</e>") <> 0
+                                If StrTmp Is Nothing Then
+                                    Console.WriteLine("Event: No Message Timeout")
+                                    DisConnect()
+                                    Exit While
+                                End If
                             End If
                             Dim EventObj As GPLEventObj = DecodeMessage(Temp)
 
@@ -179,8 +185,8 @@ Public Class EventClientClass
                     Dim ValueStr() As String
                     If Not Nstatus = 0 Then
                         DataMem = MessageIn.Substring(Nstatus, NstatusEnd - Nstatus)
-                        EventObj.StatusCode = CInt(DataMem)
-                        SubString = MessageIn.Substring(strt, Nstatus - 8)
+                        EventObj.StatusCode = CInt(DataMem.Split(",")(0))
+                        SubString = MessageIn.Substring(strt, Nstatus - 8 - strt)
                         SubStrings = SubString.Split(",")
                         EventObj.EventCode = CInt(SubStrings(0))
                         EventObj.EventThread = SubStrings(1)
@@ -196,7 +202,7 @@ Public Class EventClientClass
                         ' DataSize characters, so "<L>5</L>hello" gives "hello".
                         DataStr = MessageIn.Substring((NdataEnd + 4), DataSize)
                         EventObj.EventData = DataStr
-                        SubString = MessageIn.Substring(strt, Ndata - 3)
+                        SubString = MessageIn.Substring(strt, Ndata - 3 - strt)
                         SubStrings = SubString.Split(",")
                         EventObj.EventCode = CInt(SubStrings(0))
                         EventObj.EventThread = SubStrings(1)
