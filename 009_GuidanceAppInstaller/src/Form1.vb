@@ -343,7 +343,7 @@ Public Class Form1
         'Check for valid instruction set
         If WebProcess.isValid = False Then
             strAction = "Installation script not valid."
-            MessageBox.Show(Me, "Invalid Operation", strAction, _
+            MessageBox.Show(Me, strAction, "Invalid Operation", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return (-1)
         End If
@@ -351,7 +351,7 @@ Public Class Form1
         'Check to see that there is one available 'ftp' connections
         If isConnected = False Then
             strAction = "Not connected to Guidnace Controller"
-            MessageBox.Show(Me, "No Connection", strAction, _
+            MessageBox.Show(Me, strAction, "No Connection", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return (-1)
         End If
@@ -465,7 +465,7 @@ Public Class Form1
         'Check for valid instruction set
         If WebProcess.isValid = False Then
             strAction = "Installation script not valid."
-            MessageBox.Show(Me, "Invalid Operation", strAction, _
+            MessageBox.Show(Me, strAction, "Invalid Operation", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return (-1)
         End If
@@ -473,7 +473,7 @@ Public Class Form1
         'Check to see that there is one available 'ftp' connections
         If isConnected = False Then
             strAction = "Not connected to Guidnace Controller"
-            MessageBox.Show(Me, "No Connection", strAction, _
+            MessageBox.Show(Me, strAction, "No Connection", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return (-1)
         End If
@@ -502,7 +502,7 @@ Public Class Form1
 
                         Dim rf As Integer
                         ProgressCurrent.Value = 0
-                        ProgressCurrent.Maximum = iDir.Length - 1
+                        ProgressCurrent.Maximum = Math.Max(iDir.Length - 1, 0)
                         iDirCount = 0
                         For rf = 0 To iDir.Length - 1
                             If isInstallCancel Then
@@ -634,6 +634,7 @@ Public Class Form1
             'This information should be in the [txtFile.Text]
             gProcess = GPLBuildProcess(txtFileInfo.Text)
             iRtn = GPLInstallProcess(gProcess)
+            If iRtn <> 0 Then isInstallCancel = True
 
 dumpFile:
 
@@ -798,8 +799,12 @@ dumpFile:
                 Dim strFile As String
                 strFile = Environment.GetCommandLineArgs()(1)
                 txtFileInfo.Text = strFile
-                gProcess = GPLBuildProcess(txtFileInfo.Text)
-                lblInformation.Text = gProcess.Description
+                Try
+                    gProcess = GPLBuildProcess(txtFileInfo.Text)
+                    lblInformation.Text = gProcess.Description
+                Catch ex As Exception
+                    lblInformation.Text = ex.Message
+                End Try
             Else
                 txtFileInfo.Text = ""
             End If

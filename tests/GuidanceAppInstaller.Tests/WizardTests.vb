@@ -92,6 +92,16 @@ Public Class WizardTests
     End Sub
 
     <Fact>
+    Public Sub InvalidPackageIsNotReportedAsInstalled()
+        Dim package As String = WritePackage(1)
+        File.WriteAllText(package, "description|Nothing to install" & vbCrLf)
+        Install(package)
+        Assert.Contains("Invalid Operation: Installation script not valid.", User.Seen)
+        Assert.Contains("Installation Failed", Ctl(Of TextBox)("txtFileData").Text)
+        Assert.False(WizardButton("Next >").Enabled)
+    End Sub
+
+    <Fact>
     Public Sub StartupPageReadsAndWritesTheStartupSettings()
         Dim controller As New TcpGplEdit.Communications
         controller.Connect("127.0.0.1", "1402")
