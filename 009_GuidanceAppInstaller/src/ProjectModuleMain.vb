@@ -133,6 +133,7 @@ Module ProjectModuleMain
             s = IO.Directory.GetFiles(Path, WildCard)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Directory Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return Nothing
         End Try
 
         ' pare off the path and filename is any
@@ -168,8 +169,8 @@ Module ProjectModuleMain
     Function GetPathFromName(ByVal PathOrFile As String) As String
         Dim Path As String = ""
         Dim splitchar(1) As Char
-        PathOrFile.TrimEnd("\"c)
-        PathOrFile.TrimEnd("/"c)
+        PathOrFile = PathOrFile.TrimEnd("\"c)
+        PathOrFile = PathOrFile.TrimEnd("/"c)
 
         splitchar(0) = "\"c
         splitchar(1) = "/"c
@@ -507,8 +508,8 @@ Module ProjectModuleMain
                         Throw ex
                     End If
                 End If
-                ' Any other FTP reply ends the loop, and the function returns an empty string.
-                Exit While
+                ' Any other FTP reply is passed to the caller.
+                Throw ex
             Catch ex2 As Exception
                 Dim eRetry As Boolean = False
                 CheckForTimeout(Err(), eRetry)
@@ -544,7 +545,7 @@ Module ProjectModuleMain
                     Return True
                 Case Resource.RemoteMemory, Resource.PFileMemory, Resource.CFileMemory
                     FtpRemoveFile(fileName, False)
-                    Return False
+                    Return True
             End Select
         Catch ex As Exception
             Return False
@@ -733,6 +734,9 @@ Module ProjectModuleMain
                 sw.Close()
 
                 ' save the local file to remote (FTP) server
+                ftp.Login(userName, userPassword)
+                ftp.ConnectMode = FTPConnectMode.PASV
+                ftp.TransferType = FTPTransferType.BINARY
                 ftp.Put("gpl.tmp", srcfilename)
                 Exit While
 
@@ -748,8 +752,8 @@ Module ProjectModuleMain
                         Continue While
                     End If
                 Else
-                    ' Other FTP errors let the user retry after a 1 s pause. Answering No ends the
-                    ' loop without throwing.
+                    ' Other FTP errors let the user retry after a 1 s pause. Answering No passes
+                    ' the error to the caller.
                     If MessageBox.Show(ex.Message + " :" & ex.ReplyCode & ControlChars.CrLf & "Retry Operation ?", "File Transfer Error", MessageBoxButtons.YesNo, MessageBoxIcon.Error) = Windows.Forms.DialogResult.Yes Then
                         Console.WriteLine("FtpPutfile: Retry")
                         System.Threading.Thread.Sleep(1000)
@@ -757,9 +761,9 @@ Module ProjectModuleMain
                     End If
                 End If
 
-                C = 0
+                Throw ex
             Catch ex2 As Exception
-                sw.Close()
+                If sw IsNot Nothing Then sw.Close()
                 Dim eretry As Boolean
 
                 eretry = False
@@ -851,6 +855,7 @@ Module ProjectModuleMain
         While (True)
             Try
                 ' save the local file to remote (FTP) server
+                ftp.Login(userName, userPassword)
                 ftp.Put(SrcPath & FileName, DestPath & FileName)
                 Exit While
 
@@ -904,6 +909,7 @@ Module ProjectModuleMain
         While (True)
             Try
                 ' save the local file to remote (FTP) server
+                ftp.Login(userName, userPassword)
                 ftp.Put(SrcName, DestName)
                 Exit While
 
