@@ -1,4 +1,5 @@
 Imports System.Text.RegularExpressions
+Imports System.Globalization
 
 Public Class GplMotionObjectEdit
     Inherits System.Windows.Forms.UserControl
@@ -938,9 +939,8 @@ Public Class GplMotionObjectEdit
             EndIndex = MotionLocationEnd(r).Index
             StrPart = DataIn.Substring(StartIndex, EndIndex - StartIndex)
             moduleDef = New MotionLocationDefinition()
-            ' DecodeMotionLocation has no Try. A malformed number here throws out of the GplText
-            ' setter before the tree is rebuilt, while MotionLocations already holds only the
-            ' blocks decoded so far.
+            ' As in the other decoders, a malformed number in DecodeMotionLocation skips only its
+            ' own line and leaves the default in place.
             moduleDef = DecodeMotionLocation(StrPart)
             MotionLocations.Add(moduleDef)
         Next
@@ -992,61 +992,65 @@ Public Class GplMotionObjectEdit
             ' P.XYZ(1,2,3,4,5,6)" gives the key "xyz". The "P = New Location" line and the closing
             ' comment line have no "." and are skipped.
             Dim sVar As String() = tmp(0).Split("."c, "("c)
-            If (sVar.Length >= 2) Then
-                Dim key As String = sVar(1).ToLower().Trim()
-                If (key = "xyz") Then
-                    Dim start As Integer = InStr(tmp(0), "(")
-                    Dim finish As Integer = InStr(tmp(0), ")") - 1
-                    ' InStr is 1-based, so its result for "(" equals the 0-based index of the
-                    ' first argument character, and InStr for ")" minus one is the 0-based index
-                    ' of ")". For "P.XYZ(1,2,3,4,5,6)" start is 6, finish is 17, and Substring(6,
-                    ' 11) yields "1,2,3,4,5,6".
-                    Dim sArg As String = tmp(0).Substring(start, finish - start)
-                    Dim args As String() = sArg.Split(",")
-                    result.X = CSng(args(0))
-                    result.Y = CSng(args(1))
-                    result.Z = CSng(args(2))
-                    result.Yaw = CSng(args(3))
-                    result.Pitch = CSng(args(4))
-                    result.Roll = CSng(args(5))
-                ElseIf (key = "angles") Then
-                    Dim start As Integer = InStr(tmp(0), "(")
-                    Dim finish As Integer = InStr(tmp(0), ")") - 1
-                    Dim sArg As String = tmp(0).Substring(start, finish - start)
-                    Dim args As String() = sArg.Split(",")
-                    result.Angle01 = CSng(args(0))
-                    result.Angle02 = CSng(args(1))
-                    result.Angle03 = CSng(args(2))
-                    result.Angle04 = CSng(args(3))
-                    result.Angle05 = CSng(args(4))
-                    result.Angle06 = CSng(args(5))
-                    result.Angle07 = CSng(args(6))
-                    result.Angle08 = CSng(args(7))
-                    result.Angle09 = CSng(args(8))
-                    result.Angle10 = CSng(args(9))
-                    result.Angle11 = CSng(args(10))
-                    result.Angle12 = CSng(args(11))
-                ElseIf (key = "zclearance") Then
-                    result.ZClearance = CSng(tmp(1))
-                ElseIf (key = "config") Then
-                    result.Config = CInt(tmp(1))
-                ElseIf (key = "zworld") Then
-                    ' Values other than "true" or "false" leave ZWorld at its default, False.
-                    If (tmp(1).ToLower().Trim() = "true") Then result.ZWorld = True
-                    If (tmp(1).ToLower().Trim() = "false") Then result.ZWorld = False
-                ElseIf (key = "poswrtref") Then
-                    ' The encoder writes "P.PosWrtRef = Other.PosWrtRef", so only the part before
-                    ' the first "." of the value is kept. That gives "Other".
-                    Dim data2 As String() = tmp(1).Split(".")
-                    result.PosWrtRef = data2(0).Trim()
-                ElseIf (key = "refframe") Then
-                    result.RefFrame = tmp(1).Trim()
-                ElseIf (key = "pos") Then
-                    result.Pos = tmp(1).Trim()
-                ElseIf (key = "type") Then
-                    result.Type = CType(CInt(tmp(1)), LocationType)
+            Try
+                If (sVar.Length >= 2) Then
+                    Dim key As String = sVar(1).ToLower().Trim()
+                    If (key = "xyz") Then
+                        Dim start As Integer = InStr(tmp(0), "(")
+                        Dim finish As Integer = InStr(tmp(0), ")") - 1
+                        ' InStr is 1-based, so its result for "(" equals the 0-based index of the
+                        ' first argument character, and InStr for ")" minus one is the 0-based index
+                        ' of ")". For "P.XYZ(1,2,3,4,5,6)" start is 6, finish is 17, and Substring(6,
+                        ' 11) yields "1,2,3,4,5,6".
+                        Dim sArg As String = tmp(0).Substring(start, finish - start)
+                        Dim args As String() = sArg.Split(",")
+                        result.X = Single.Parse(args(0), CultureInfo.InvariantCulture)
+                        result.Y = Single.Parse(args(1), CultureInfo.InvariantCulture)
+                        result.Z = Single.Parse(args(2), CultureInfo.InvariantCulture)
+                        result.Yaw = Single.Parse(args(3), CultureInfo.InvariantCulture)
+                        result.Pitch = Single.Parse(args(4), CultureInfo.InvariantCulture)
+                        result.Roll = Single.Parse(args(5), CultureInfo.InvariantCulture)
+                    ElseIf (key = "angles") Then
+                        Dim start As Integer = InStr(tmp(0), "(")
+                        Dim finish As Integer = InStr(tmp(0), ")") - 1
+                        Dim sArg As String = tmp(0).Substring(start, finish - start)
+                        Dim args As String() = sArg.Split(",")
+                        result.Angle01 = Single.Parse(args(0), CultureInfo.InvariantCulture)
+                        result.Angle02 = Single.Parse(args(1), CultureInfo.InvariantCulture)
+                        result.Angle03 = Single.Parse(args(2), CultureInfo.InvariantCulture)
+                        result.Angle04 = Single.Parse(args(3), CultureInfo.InvariantCulture)
+                        result.Angle05 = Single.Parse(args(4), CultureInfo.InvariantCulture)
+                        result.Angle06 = Single.Parse(args(5), CultureInfo.InvariantCulture)
+                        result.Angle07 = Single.Parse(args(6), CultureInfo.InvariantCulture)
+                        result.Angle08 = Single.Parse(args(7), CultureInfo.InvariantCulture)
+                        result.Angle09 = Single.Parse(args(8), CultureInfo.InvariantCulture)
+                        result.Angle10 = Single.Parse(args(9), CultureInfo.InvariantCulture)
+                        result.Angle11 = Single.Parse(args(10), CultureInfo.InvariantCulture)
+                        result.Angle12 = Single.Parse(args(11), CultureInfo.InvariantCulture)
+                    ElseIf (key = "zclearance") Then
+                        result.ZClearance = CSng(tmp(1))
+                    ElseIf (key = "config") Then
+                        result.Config = CInt(tmp(1))
+                    ElseIf (key = "zworld") Then
+                        ' Values other than "true" or "false" leave ZWorld at its default, False.
+                        If (tmp(1).ToLower().Trim() = "true") Then result.ZWorld = True
+                        If (tmp(1).ToLower().Trim() = "false") Then result.ZWorld = False
+                    ElseIf (key = "poswrtref") Then
+                        ' The encoder writes "P.PosWrtRef = Other.PosWrtRef", so only the part before
+                        ' the first "." of the value is kept. That gives "Other".
+                        Dim data2 As String() = tmp(1).Split(".")
+                        result.PosWrtRef = data2(0).Trim()
+                    ElseIf (key = "refframe") Then
+                        result.RefFrame = tmp(1).Trim()
+                    ElseIf (key = "pos") Then
+                        result.Pos = tmp(1).Trim()
+                    ElseIf (key = "type") Then
+                        result.Type = CType(CInt(tmp(1)), LocationType)
+                    End If
                 End If
-            End If
+            Catch ex As Exception
+                System.Console.WriteLine(ex.Message)
+            End Try
         Next
         Return result
     End Function
@@ -1532,14 +1536,14 @@ AddProfile:
                 ' The integer written here must match the LocationType values, Cartesian 0 and
                 ' Angles 1, that the decoder casts back.
                 data = data & "    " & cli.LocationName & ".Type = 1" & ControlChars.CrLf
-                data = data & "    " & cli.LocationName & ".Angles(" & cli.Angle01.ToString() & "," & cli.Angle02.ToString() & "," & cli.Angle03.ToString() & "," & _
-                                    cli.Angle04.ToString() & "," & cli.Angle05.ToString() & "," & cli.Angle06.ToString() & "," & cli.Angle07.ToString() & "," & _
-                                    cli.Angle08.ToString() & "," & cli.Angle09.ToString() & "," & cli.Angle10.ToString() & "," & cli.Angle11.ToString() & "," & _
-                                    cli.Angle12.ToString() & ")" & ControlChars.CrLf
+                data = data & "    " & cli.LocationName & ".Angles(" & cli.Angle01.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle02.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle03.ToString(CultureInfo.InvariantCulture) & "," & _
+                                    cli.Angle04.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle05.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle06.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle07.ToString(CultureInfo.InvariantCulture) & "," & _
+                                    cli.Angle08.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle09.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle10.ToString(CultureInfo.InvariantCulture) & "," & cli.Angle11.ToString(CultureInfo.InvariantCulture) & "," & _
+                                    cli.Angle12.ToString(CultureInfo.InvariantCulture) & ")" & ControlChars.CrLf
             Else
                 data = data & "    " & cli.LocationName & ".Type = 0" & ControlChars.CrLf
-                data = data & "    " & cli.LocationName & ".XYZ(" & cli.X.ToString() & "," & cli.Y.ToString() & "," & cli.Z.ToString() & "," & _
-                                cli.Yaw.ToString() & "," & cli.Pitch.ToString() & "," & cli.Roll.ToString() & ")" & ControlChars.CrLf
+                data = data & "    " & cli.LocationName & ".XYZ(" & cli.X.ToString(CultureInfo.InvariantCulture) & "," & cli.Y.ToString(CultureInfo.InvariantCulture) & "," & cli.Z.ToString(CultureInfo.InvariantCulture) & "," & _
+                                cli.Yaw.ToString(CultureInfo.InvariantCulture) & "," & cli.Pitch.ToString(CultureInfo.InvariantCulture) & "," & cli.Roll.ToString(CultureInfo.InvariantCulture) & ")" & ControlChars.CrLf
             End If
             data = data & "    " & cli.LocationName & ".ZWorld = " & cli.ZWorld.ToString() & ControlChars.CrLf
             data = data & "    " & cli.LocationName & ".ZClearance = " & cli.ZClearance.ToString() & ControlChars.CrLf
@@ -1603,6 +1607,15 @@ AddProfile:
         ' MotionLocationDefinition, since the frame property is called FrameType.
         Select Case e.ChangedItem.Label.ToString()
             Case "LocationName", "ProfileName", "FrameName"
+                Dim items As ArrayList = MotionFrames
+                If e.ChangedItem.Label.ToString() = "LocationName" Then items = MotionLocations
+                If e.ChangedItem.Label.ToString() = "ProfileName" Then items = MotionProfiles
+                If NameInUse(items, PropertyGrid1.SelectedObject, e.ChangedItem.PropertyDescriptor, CStr(e.ChangedItem.Value)) Then
+                    e.ChangedItem.PropertyDescriptor.SetValue(PropertyGrid1.SelectedObject, e.OldValue)
+                    PropertyGrid1.Refresh()
+                    MessageBox.Show("The specified name already exists and cannot be used.  Please specify a unique name.", "Name Already Exists", MessageBoxButtons.OK)
+                    Exit Sub
+                End If
                 ' Keeps the node text equal to the object name, which every lookup by node text
                 ' relies on.
                 tvObjects.SelectedNode.Text = CStr(e.ChangedItem.Value)
@@ -1622,6 +1635,14 @@ AddProfile:
         RaiseEvent GplObjectChanged()
     End Sub
 
+    Private Function NameInUse(ByVal items As ArrayList, ByVal owner As Object, ByVal prop As System.ComponentModel.PropertyDescriptor, ByVal name As String) As Boolean
+        Dim item As Object
+        For Each item In items
+            If (Not item Is owner) AndAlso String.Compare(CStr(prop.GetValue(item)), name, True) = 0 Then Return True
+        Next
+        Return False
+    End Function
+
 
 #End Region
 
@@ -1635,6 +1656,7 @@ AddProfile:
 
     Private Sub RecordMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RecordMenuItem.Click
         ExecuteAppAction(AppAction.Record)
+        RaiseEvent GplObjectChanged()
     End Sub
 
     '*** MouseDown
