@@ -314,7 +314,7 @@ Public Class GplRobot
             ' running but idle while the connection is down.
             TimerUpdateStatus.Enabled = False
             Call UpdateStatus()
-            TimerUpdateStatus.Enabled = True
+            TimerUpdateStatus.Enabled = isActive
         End If
     End Sub
 
