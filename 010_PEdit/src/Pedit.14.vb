@@ -166,6 +166,8 @@ Partial Public Class pEdit
             End If
         Else
             fileSaveButton.Enabled = False
+            fileSaveMenuItem.Enabled = False
+            StatusIsModified = False
             fileModified.Text = "none"
             fileInfoPanel.Text = "none"
             fileInfoPanel.Icon = Nothing
@@ -250,7 +252,7 @@ Partial Public Class pEdit
                 Return False
             End If
         Catch ex As Exception
-            MessageBox.Show("Break Point Set Error", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, "Break Point Set Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 
@@ -263,7 +265,7 @@ Partial Public Class pEdit
                 tcpObject = gComm.BreakPointClear("", "", 0)
             End If
         Catch ex As Exception
-            MessageBox.Show("Break Point Set Error", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, "Break Point Clear Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -284,7 +286,7 @@ Partial Public Class pEdit
                 End If
             End If
         Catch ex As Exception
-            MessageBox.Show("Break Point Set Error", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, "Break Point Clear Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 #End Region
