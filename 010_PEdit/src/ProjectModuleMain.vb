@@ -67,9 +67,9 @@ Module ProjectModuleMain
 
                         delimStr = ","
                         delimiter = delimStr.ToCharArray()
-                        ' Only words(1) is kept, so a value containing a comma is cut at its first
-                        ' comma.
-                        words = ReadLine.Split(delimiter)
+                        ' Only the first comma splits, so words(1) holds the whole value, commas
+                        ' included.
+                        words = ReadLine.Split(delimiter, 2)
                         ' Keys are matched in lower case, so key case in the file does not matter;
                         ' value case is kept.
                         Comnt = words(0).ToLower

@@ -113,6 +113,15 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub AStoredValueHoldingACommaIsKeptWhole()
+        StoreTrialStart(Now.AddDays(-2))
+        Dim preferences As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Preferences.gpr")
+        File.WriteAllText(preferences, "*logfilename,/tmp/com,log.txt" & vbCrLf)
+        RunMain(DialogResult.No, Sub(frm, a) Return, keepSaved:=True)
+        Assert.Contains("*logfilename,/tmp/com,log.txt", File.ReadAllLines(preferences))
+    End Sub
+
+    <Fact>
     Public Sub AnExpiredTrialLeavesOnlyHelpToReachActivation()
         StoreTrialStart(Now.AddDays(-31))
         Dim answers As ModalAnswerer = RunMain(DialogResult.OK, Sub(frm, a)
