@@ -38,9 +38,8 @@ Public Class dlgPrompt
 
         'Do not allow Spaces
         If e.KeyChar = Chr(32) Then
-            ' The space is dropped and an underscore goes at the end of the text, not at the
-            ' caret.
-            txtPrompt.AppendText("_")
+            ' The space is dropped and an underscore goes at the caret instead.
+            txtPrompt.SelectedText = "_"
             e.Handled = True
             Return
         End If
