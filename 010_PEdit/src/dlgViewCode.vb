@@ -8,6 +8,7 @@ Partial Public Class dlgViewCode
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        rtData.ReadOnly = True
 
     End Sub
 
@@ -21,9 +22,10 @@ Partial Public Class dlgViewCode
     End Sub
 
     Private Sub rtData_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles rtData.KeyPress
+        If Char.IsControl(e.KeyChar) Then Return
         MessageBox.Show("This dialog is for viewing generated code and cannot be edited.", "Read Only", _
             MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        ' Discarding every typed character keeps the text as generated; the Copy menu still works.
+        ' The box is read-only, so the text stays as generated; the Copy menu and shortcut still work.
         e.Handled = True
     End Sub
     Private Sub cmCopyMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmCopyMenuItem.Click
