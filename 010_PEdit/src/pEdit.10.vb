@@ -198,7 +198,7 @@ SearchDeclarations:
                                                 ' scope.
                                                 If token.Text.ToLower = "sub" OrElse token.Text.ToLower = "function" Then
                                                     GoTo SearchModule
-                                                ElseIf token.Text.ToLower = FullName.ToLower Then
+                                                ElseIf token.Text.ToLower = FullName.Split("."c)(0).ToLower Then
                                                     Do While stream.Position > 0
                                                         token = stream.Read()
                                                         Select Case token.Key
@@ -211,10 +211,12 @@ SearchDeclarations:
                                                                         token = stream.Read()
                                                                         Select Case token.Key
                                                                             ' Unlike the procedure stage, a native type also
-                                                                            ' triggers the retry here, and no member part is
-                                                                            ' appended.
+                                                                            ' triggers the retry here. The member is kept as
+                                                                            ' there.
                                                                             Case "IdentifierToken", "ClassNameToken", "NativeTypeToken"
+                                                                                Parts = FullName.Split(".")
                                                                                 FullName = token.Text
+                                                                                If Parts.Length > 1 Then FullName += "." & Parts(1)
                                                                                 If redo Then
                                                                                     GoTo SearchCache
                                                                                 Else
@@ -421,6 +423,9 @@ SearchCache:
                     ElseIf CacheDefName Is Nothing OrElse CacheDefName.Length <= 0 Then
                         'Not a fully describable object, may be a language construct, or a variable ready not falling under the above schemas.
                         Exit Sub
+                    ElseIf CacheDefName.ToLower = ReturnName.ToLower AndAlso Parts.Length <= 2 Then
+                        'The cache gave back the same class name, so another pass would find nothing new.
+                        Exit Sub
                     Else
                         If Parts.Length > 1 Then
                             ' The class name from the cache replaces the variable and keeps the
@@ -435,7 +440,7 @@ SearchCache:
                 Loop
             End If
         Catch ex As Exception
-            Console.WriteLine(ex.Message, "GetDef Error")
+            Console.WriteLine("GetDef Error: " & ex.Message)
         End Try
     End Sub
 
