@@ -129,10 +129,10 @@ Partial Public Class pEdit
                         GoTo G_Err
 
                     Catch ex As Exception
-
+                        MessageBox.Show(ex.Message, "Debug Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
 
-' An exception inside the stop loop is swallowed and also lands here, so the thread, project and
+' An exception inside the stop loop is shown and also lands here, so the thread, project and
 ' toolbar views are refreshed either way. Editors locked for debugging are unlocked.
 G_Continue:
                     GetThreadInfo(True)
