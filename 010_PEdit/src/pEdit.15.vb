@@ -343,6 +343,7 @@ NextToken:
 
 		End While
 
+		GPLTokenizer.Dispose()
 		Return ObjectList
 	End Function
 
@@ -445,6 +446,7 @@ NextToken:
 					Exit While
 			End Select
 		End While
+		dlg.Dispose()
 		UpdateDebugToolBar()
 	End Sub
 
@@ -488,7 +490,7 @@ NextToken:
 				Path = GPLAppPath & GPLlayoutFolder & GPLlayoutDefault
 				DWM.LoadLayoutFromFile(Path)
 			Catch ex2 As Exception
-				MessageBox.Show(ex.Message, "Failed Loading Layout", MessageBoxButtons.OK, MessageBoxIcon.Error)
+				MessageBox.Show(ex2.Message, "Failed Loading Layout", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			End Try
 		End Try
 	End Sub
