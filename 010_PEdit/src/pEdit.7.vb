@@ -148,6 +148,7 @@ Partial Public Class pEdit
         ' The About form is modal and a new one is created each time.
         Dim aboutForm As New frmAbout
         aboutForm.ShowDialog()
+        aboutForm.Dispose()
     End Sub
 
     Private Sub languageCustomMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles languageCustomMenuItem.Click
@@ -296,6 +297,7 @@ Partial Public Class pEdit
         ' Go To Line is modal and owned by this form, so the editor cannot be edited while it
         ' is open.
         goToForm.ShowDialog(Me)
+        goToForm.Dispose()
     End Sub
 
     ''' <summary>
