@@ -255,8 +255,8 @@ Partial Class pEdit
                                     End If
                                 Next i
                                 ' Tooltip text is read as markup, so the value is encoded
-                                ' before it is displayed.
-                                sTemp = HttpUtility.HtmlAttributeEncode(sTemp)
+                                ' before it is displayed, keeping the inserted line breaks.
+                                sTemp = HttpUtility.HtmlAttributeEncode(sTemp).Replace("&lt;br/>", "<br/>")
                                 e.ToolTipText = sTemp
                             Else
                                 e.ToolTipText = Message.objStatusDesc
