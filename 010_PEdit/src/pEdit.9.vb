@@ -356,7 +356,7 @@ RECALL:
         Catch ex As Exception
             ' Any failure during lookup is written to the console and never reaches the editor, so
             ' typing continues without a list.
-            Console.WriteLine(ex.Message, "Trigger Error")
+            Console.WriteLine("Trigger Error: " & ex.Message)
         End Try
     End Sub
 
