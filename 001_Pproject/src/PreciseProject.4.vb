@@ -116,7 +116,7 @@ Partial Public Class PreciseProject
             ' The error goes both to the output pane and to a message box. Files written before
             ' the failure stay in place.
             RaiseEvent PlOutputInfo("Error during transfer: " & ex.Message & "," & ex.Source & vbCrLf, False)
-            MessageBox.Show("Error during transfer", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, "Error during transfer", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         dlgStt.Hide()
