@@ -574,7 +574,7 @@ Partial Public Class PreciseProject
         Try
             GetFile(Resource.CFileMemory, sCurPath, sSrcCode)
 
-            RaiseEvent PlFileEditRequest(sCurPath, sSrcCode, 8, True, aReturn)
+            RaiseEvent PlFileEditRequest(sCurPath, sSrcCode, Resource.CFileMemory, True, aReturn)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error reading memory", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -490,8 +490,8 @@ RETRY:
                 Dim rPath As String = tvFTP.SelectedNode.FullPath
                 Dim fData As String = ""
                 Call PlGetFile(rPath, fData)
-                ' ftype 9, isReadOnly False and no project list are fixed for every edit request.
-                RaiseEvent PlFileEditRequest(rPath, fData, 9, False, Nothing)
+                ' The type RemoteFTP, isReadOnly False and no project list are fixed for every edit request.
+                RaiseEvent PlFileEditRequest(rPath, fData, Resource.RemoteFTP, False, Nothing)
             Case AppAction.FilePreview
                 gplPreviewFile(tvFTP.SelectedNode)
             Case AppAction.FileRemove

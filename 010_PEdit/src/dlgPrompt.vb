@@ -51,8 +51,7 @@ Public Class dlgPrompt
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' 1 equals DialogResult.OK, so callers testing for OK accept the typed name.
-        Me.DialogResult = 1
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 
