@@ -18,7 +18,6 @@ Public Class ObjectBrowser
 
     Private Sub OpenLink()
         Dim startPage As String
-        Dim frm As Control = tvObjects
         Dim hpnav As System.Windows.Forms.HelpNavigator
         Dim ShowDefaultMessage As Boolean = False
         Dim ErrorMessage As String = "Direct help for this item does not exist.  " & _
@@ -36,7 +35,7 @@ Public Class ObjectBrowser
 
         ' AppPath must end with a separator. For example, "bin\" gives "bin\..\GDSshared\" plus
         ' the help file.
-        Help.ShowHelp(frm, AppPath & "..\GDSshared\" & GPLhelpFile, hpnav, startPage)
+        Help.ShowHelp(tvObjects, AppPath & "..\GDSshared\" & GPLhelpFile, hpnav, startPage)
 
         If ShowDefaultMessage Then
             MessageBox.Show(ErrorMessage, "No Help Found", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -116,12 +115,11 @@ Public Class ObjectBrowser
 
     Public Sub GPLOpenHelp()
         Dim startPage As String
-        Dim frm As Control = tvObjects
         Dim hpnav As System.Windows.Forms.HelpNavigator
 
         startPage = "root\welcome.htm"
         hpnav = System.Windows.Forms.HelpNavigator.Topic
-        Help.ShowHelp(frm, AppPath & "..\GDSshared\" & GPLhelpFile, hpnav, startPage)
+        Help.ShowHelp(tvObjects, AppPath & "..\GDSshared\" & GPLhelpFile, hpnav, startPage)
 
     End Sub
 
