@@ -21,7 +21,7 @@ Public Class FileManagerTests
         If Directory.Exists(Path.Combine(disk, "flash/pftp")) Then Directory.Delete(Path.Combine(disk, "flash/pftp"), True)
         Directory.CreateDirectory(Path.Combine(disk, "flash/pftp"))
         File.WriteAllText(Path.Combine(disk, "flash/pftp/a.txt"), "first text")
-        ' As pEdit.12.vb connects GPLFTP and Pedit.14.vb activates the file manager with it.
+        ' As pEdit.AppActions.vb connects GPLFTP and pEdit.StatusAndBreakpoints.vb activates the file manager with it.
         Dim gplftp As New FTPClient
         gplftp.RemoteHost = "127.0.0.1"
         gplftp.Connect()
