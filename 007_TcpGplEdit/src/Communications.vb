@@ -114,11 +114,7 @@ Public Class Communications
             ' tries again from scratch.
             isConnected = False
             EventTimer.Enabled = False
-            If Not Client Is Nothing Then
-                Client.GplClearConnection()
-                Client.Close()
-                Client = Nothing
-            End If
+            DisConnect()
             LastIPAddress = ""
             LastPort = ""
             Throw err
