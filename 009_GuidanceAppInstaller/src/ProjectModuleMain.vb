@@ -504,11 +504,9 @@ Module ProjectModuleMain
                     If C < 3 Then
                         System.Threading.Thread.Sleep(750)
                         Continue While
-                    Else
-                        Throw ex
                     End If
                 End If
-                ' Any other FTP reply is passed to the caller.
+                ' The third 550 reply, and any other FTP reply, is passed to the caller.
                 Throw ex
             Catch ex2 As Exception
                 Dim eRetry As Boolean = False
