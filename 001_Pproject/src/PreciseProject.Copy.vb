@@ -501,15 +501,18 @@ EndCopy:
 
                 Case AppAction.FileLoadProject
                     Dim pResource As Resource
-                    FeedbackMsg = "Transfer to memory Project: " & lclProjectPath & projectText & vbCrLf
-                    Dim selectedProject As String = tvProjects.SelectedNode.Text
-                    pResource = tvProjects.SelectedNode.Tag
+                    Dim projectNode As TreeNode = tvProjects.SelectedNode
+                    pResource = projectNode.Tag
                     ' A selected component stands for its parent project.
                     If pResource = Resource.CFileFlash Then
-                        pResource = tvProjects.SelectedNode.Parent.Tag
+                        projectNode = projectNode.Parent
                     ElseIf pResource = Resource.CFileLocal Then
-                        pResource = tvProjects.SelectedNode.Parent.Tag
+                        projectNode = projectNode.Parent
                     End If
+                    pResource = projectNode.Tag
+                    projectText = projectNode.Text
+                    FeedbackMsg = "Transfer to memory Project: " & lclProjectPath & projectText & vbCrLf
+                    Dim selectedProject As String = projectText
                     Dim okToContinue As Boolean = False
                     ' Loading goes ahead only if the handlers leave okToContinue False.
                     RaiseEvent PlSaveAll(okToContinue)
@@ -524,7 +527,7 @@ EndCopy:
                                                 "Error Loading Project", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
                         Else
-                            copyProject(tvProjects.SelectedNode, Nothing)
+                            copyProject(projectNode, Nothing)
                         End If
                         ' The memory tree is rebuilt even if loading reported an error.
                         BuildTreeView(New TreeNode, Resource.RemoteMemory)

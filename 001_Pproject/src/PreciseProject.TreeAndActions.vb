@@ -228,10 +228,10 @@ Partial Public Class PreciseProject
                     End If
                     Select Case currResource
                         Case Resource.RemoteFlash, Resource.PFileFlash, Resource.CFileFlash
-                            BuildTreeView(tvProjects.SelectedNode, Resource.RemoteFlash)
+                            BuildTreeView(tvProjects.Nodes(0), Resource.RemoteFlash)
                             tvProjects.Nodes(0).Expand()
                         Case Resource.PClocal, Resource.PFileLocal, Resource.CFileLocal
-                            BuildTreeView(tvProjects.SelectedNode, Resource.PClocal)
+                            BuildTreeView(tvProjects.Nodes(currRun), Resource.PClocal)
                             tvProjects.Nodes(currRun).Expand()
                         Case Resource.RemoteMemory, Resource.PFileMemory, Resource.CFileMemory
                             BuildTreeView(tvMemory.SelectedNode, Resource.RemoteMemory)

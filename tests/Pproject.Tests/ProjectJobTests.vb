@@ -138,6 +138,27 @@ Public Class ProjectJobTests
             p.Menu("FileImport")
             Assert.True(File.Exists(p.PcPath & "Ppimport/Main.gpl"))
             Assert.NotNull(p.Node("PC Local/Ppimport/Main.gpl"))
+            ' With a file of a project selected, the new project still joins the PC root.
+            Dim second As String = p.MakeProject(Path.Combine(Path.GetDirectoryName(outside), "Ppimport2"))
+            p.Click("PC Local/Ppimport/Main.gpl")
+            p.NextFolder(second)
+            p.Menu("FileImport")
+            Assert.NotNull(p.Node("PC Local/Ppimport2/Main.gpl"))
+            Assert.Empty(p.Node("PC Local/Ppimport/Main.gpl").Nodes)
+        End Using
+        ' Into the flash with a flash project selected: the flash root lists the new project.
+        Using p As New ProjectPanel(True)
+            Dim outside As String = p.MakeProject(Path.Combine(Path.GetTempPath(), "pproject-in-" & Guid.NewGuid.ToString("N").Substring(0, 6), "Ppimportfl"))
+            p.Made(Path.GetDirectoryName(outside))
+            p.MakeProject(Path.Combine(Flash, "Ppflhere"))
+            p.Made(Path.Combine(Flash, "Ppimportfl"))
+            p.Activate()
+            p.Click("GPL Flash/Ppflhere")
+            p.NextFolder(outside)
+            p.Menu("FileImport")
+            Assert.True(File.Exists(Path.Combine(Flash, "Ppimportfl/Main.gpl")))
+            Assert.NotNull(p.Node("GPL Flash/Ppimportfl/Main.gpl"))
+            Assert.Null(p.Node("GPL Flash/Ppflhere/Ppimportfl"))
         End Using
     End Sub
 
@@ -196,11 +217,19 @@ Public Class ProjectJobTests
         Using p As New ProjectPanel(True)
             p.MakeProject(p.PcPath & "Pppcload")
             p.Made(Path.Combine(Memory, "Pppcload"))
+            p.MakeProject(p.PcPath & "Pppcload2")
+            p.Made(Path.Combine(Memory, "Pppcload2"))
+            p.Made(Path.Combine(Memory, "Main.gpl"))
             p.Activate()
             p.Click("PC Local/Pppcload")
             p.Menu("FileLoad")
             Assert.Equal(File.ReadAllLines(p.PcPath & "Pppcload/Main.gpl"), File.ReadAllLines(Path.Combine(Memory, "Pppcload/Main.gpl")))
             Assert.NotNull(p.Node("Pppcload/Main.gpl", "tvMemory"))
+            ' A selected file stands for its project.
+            p.Click("PC Local/Pppcload2/Main.gpl")
+            p.Menu("FileLoad")
+            Assert.True(File.Exists(Path.Combine(Memory, "Pppcload2/Main.gpl")))
+            Assert.False(Directory.Exists(Path.Combine(Memory, "Main.gpl")))
         End Using
     End Sub
 
