@@ -520,19 +520,23 @@ RETRY:
 
     Private Sub tvFTP_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tvFTP.MouseDown
         ' Makes a right click select the node under the pointer before the context menu acts. Over
-        ' an empty area GetNodeAt returns Nothing and the selection is cleared.
+        ' an empty area GetNodeAt returns Nothing and the selection is cleared, so the menu does
+        ' nothing.
         Me.tvFTP.SelectedNode = Me.tvFTP.GetNodeAt(e.X, e.Y)
     End Sub
 
     Private Sub cmEditMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmEditMenuItem.Click
+        If tvFTP.SelectedNode Is Nothing Then Exit Sub
         ExecuteAppAction(AppAction.FileEdit)
     End Sub
 
     Private Sub cmRemoveMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmRemoveMenuItem.Click
+        If tvFTP.SelectedNode Is Nothing Then Exit Sub
         ExecuteAppAction(AppAction.FileRemove)
     End Sub
 
     Private Sub cmPreviewMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmPreviewMenuItem.Click
+        If tvFTP.SelectedNode Is Nothing Then Exit Sub
         ExecuteAppAction(AppAction.FilePreview)
     End Sub
 #End Region

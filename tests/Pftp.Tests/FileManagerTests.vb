@@ -94,6 +94,18 @@ Public Class FileManagerTests
     End Sub
 
     <Fact>
+    Public Sub MenuAfterARightClickOnTheEmptyAreaDoesNothing()
+        SelectFile()
+        Dim args As New MouseEventArgs(MouseButtons.Right, 1, 5, Tree.Height - 5, 0)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tree, {args})
+        For Each entry As String In {"Edit File", "Preview File", "Remove File"}
+            ClickMenu(entry)
+        Next
+        Assert.Null(edited)
+        Assert.True(File.Exists(Path.Combine(disk, "flash/pftp/a.txt")))
+    End Sub
+
+    <Fact>
     Public Sub PreviewShowsTheFileInQuickView()
         Dim shown As String = Nothing
         SelectFile()
