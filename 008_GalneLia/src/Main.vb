@@ -1020,9 +1020,9 @@ Save_Exit:
             'Get the plot color for this data type (in OLE color)
             GrPlotColors(i) = Drawing.ColorTranslator.ToOle(DLColors(DTselected))
 
-            ' A type whose samples are all zero has equal min and max, so it is copied raw instead
-            ' of being divided by zero.
-            If chkNormalize.CheckState = CheckState.Unchecked Or DLMaxAbs(DTselected) = 0 Then
+            ' A type whose samples all hold one value has equal min and max, so it is copied raw
+            ' instead of being divided by zero.
+            If chkNormalize.CheckState = CheckState.Unchecked Or DLMax(DTselected) = DLMin(DTselected) Then
                 'Only scale the time axis
                 For SampleNo = GrSampleStart To GrSampleEnd
                     GrGraph(i, SampleNo - GrSampleStart) = DLSamples(DTselected, SampleNo)
@@ -1222,27 +1222,35 @@ Save_Exit:
 
     Private Sub txtRange_1_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtRange_1.Leave
         'Request a change to the new vertical minimum
-        If GrInhibitDraw = False And DLValidData Then
-            Dim NewRange As Double
-            NewRange = CDbl(txtRange_1.Text)
-            ' While normalising, ComputeGraph overwrites Ymin and Ymax. A typed limit therefore
-            ' only holds with Normalize off.
-            If NewRange < Graph.Ymax Then Graph.Ymin = NewRange
-            ComputeGraph()
-            DrawGraph()
-        End If
+        Try
+            If GrInhibitDraw = False And DLValidData Then
+                Dim NewRange As Double
+                NewRange = CDbl(txtRange_1.Text)
+                ' While normalising, ComputeGraph overwrites Ymin and Ymax. A typed limit therefore
+                ' only holds with Normalize off.
+                If NewRange < Graph.Ymax Then Graph.Ymin = NewRange
+                ComputeGraph()
+                DrawGraph()
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Invalid data entry", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+        End Try
     End Sub
 
     Private Sub txtRange_0_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtRange_0.Leave
         'Request a change to the new vertical maximum
-        If GrInhibitDraw = False And DLValidData Then
-            Dim NewRange As Double
-            NewRange = CDbl(txtRange_0.Text)
-            ' As with Ymin, this value only holds with Normalize off.
-            If NewRange > Graph.Ymin Then Graph.Ymax = NewRange
-            ComputeGraph()
-            DrawGraph()
-        End If
+        Try
+            If GrInhibitDraw = False And DLValidData Then
+                Dim NewRange As Double
+                NewRange = CDbl(txtRange_0.Text)
+                ' As with Ymin, this value only holds with Normalize off.
+                If NewRange > Graph.Ymin Then Graph.Ymax = NewRange
+                ComputeGraph()
+                DrawGraph()
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Invalid data entry", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+        End Try
     End Sub
 
     Private Sub txtRange_3_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtRange_3.Leave

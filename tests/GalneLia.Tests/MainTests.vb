@@ -148,6 +148,13 @@ Public Class MainTests
         Assert.Equal(100, traces.Cast(Of Double).Max())
         Assert.Equal({25.0, 50.0}, {traces(0, 25), traces(1, 3)})
         Assert.Equal("102.5..-2.5", main.txtRange_0.Text & ".." & main.txtRange_1.Text)
+        ' A trace whose samples all hold one value has no range to scale by and is drawn as it is.
+        Dim flat As String = Path.Combine(folder, "flat.pdl")
+        File.WriteAllLines(flat, File.ReadAllLines(pdl).Select(Function(l) If(l.StartsWith("."), l, l.Substring(0, l.LastIndexOf(",")) & ", 5")))
+        Load(flat)
+        traces = CType(main.Graph.value, Double(,))
+        Assert.Equal(5.0, traces(2, 40))
+        Assert.DoesNotContain(traces.Cast(Of Double), AddressOf Double.IsNaN)
     End Sub
 
     <Fact>
@@ -184,6 +191,12 @@ Public Class MainTests
             Raise(main.txtRange_1, "OnLeave", EventArgs.Empty)
             Assert.Equal(limit, main.Graph.Ymin)
         Next
+        ' Text that is no number is refused with a message, and the limits stay.
+        For Each box As TextBox In {main.txtRange_0, main.txtRange_1}
+            Type(box, "abc")
+        Next
+        Assert.Equal(2, answers.Seen.Where(Function(s) s.StartsWith("Invalid data entry")).Count())
+        Assert.Equal(0.0005, main.Graph.Ymin)
     End Sub
 
     <Fact>
