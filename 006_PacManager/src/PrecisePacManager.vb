@@ -127,10 +127,8 @@ Public Class PrecisePacManager
         If TvTag.Controller.isModified Then
             ' CType between the two enums converts by numeric value, so Resource and ResourceDest
             ' must use the same numbers for PC and remote.
-            GPLSaveFiles(CType(tvResourceType, ResourceDest), RootPath, sFile, FileData)
-            ' GPLSaveFiles returns normally after showing an error, so this flag is cleared in
-            ' either case.
-            TvTag.Controller.isModified = False
+            ' GPLSaveFiles shows an error itself and returns False, and the flag then stays set.
+            If GPLSaveFiles(CType(tvResourceType, ResourceDest), RootPath, sFile, FileData) Then TvTag.Controller.isModified = False
         End If
 
         'Check Robot Data files
@@ -152,24 +150,26 @@ Public Class PrecisePacManager
                 ' robot 10 would give robot010.pac.
                 sFile = "robot0" & RobDef.RobotNum.ToString & ".pac"
                 FileData = RobDef.RobotPAC.EncodeData
-                GPLSaveFiles(CType(tvResourceType, ResourceDest), RootPath, sFile, FileData)
-                RobDef.isModified = False
+                If GPLSaveFiles(CType(tvResourceType, ResourceDest), RootPath, sFile, FileData) Then RobDef.isModified = False
             End If
         Next
     End Sub
-    Public Sub GPLSaveFiles(ByVal Mode As ResourceDest, ByVal sPath As String, ByVal sFile As String, ByVal fData As String)
+    Public Function GPLSaveFiles(ByVal Mode As ResourceDest, ByVal sPath As String, ByVal sFile As String, ByVal fData As String) As Boolean
         ' Remote writes need an active GPLcomm link; local writes go ahead without it.
         If Mode = ResourceDest.RemoteConfig AndAlso Not (GPLcomm.IsActive) Then
             MessageBox.Show("GDE is not able to save this file because it is not connected to the controller.", "Connection not available", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Exit Sub
+            Return False
         End If
-        ' Errors are shown here and not passed on, so callers always continue after this returns.
+        ' Errors are shown here and not passed on; the result tells callers whether the file was
+        ' written.
         Try
             ProjectModuleMain.PutFile(Mode, sPath, sFile, fData)
         Catch ex As Exception
             MessageBox.Show(ex.Message & ": " & ex.Source, "File Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
     Public Function GPLBuildConfiguration(ByVal config As ConfigDef) As Integer
 
         ' Builds a new flash set from the templates in PcAppDir\Library\DefaultConfig. The order
@@ -278,7 +278,7 @@ Public Class PrecisePacManager
                                             If dID.DataType = DataIDDef.PType.Pstring Then
                                                 aModel.RobotPAC.SetPdbNumS(dID.DataID, j, dID.IdData)
                                             Else
-                                                aModel.RobotPAC.SetPdbNum(dID.DataID, j, CSng(dID.IdData))
+                                                aModel.RobotPAC.SetPdbNum(dID.DataID, j, Single.Parse(dID.IdData, Globalization.CultureInfo.InvariantCulture))
                                             End If
                                         End If
                                 End Select

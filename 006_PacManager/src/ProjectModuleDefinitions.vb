@@ -474,7 +474,8 @@ Public Class PacFileObject
         Return Stt
     End Function
     ''' <summary>
-    ''' CSng accepts the space-padded elements DecodeData writes. A quoted or non-numeric element
+    ''' Single.Parse accepts the space-padded elements DecodeData writes, read with a decimal point
+    ''' whatever the culture. A quoted or non-numeric element
     ''' returns 0, the same as a stored 0.
     ''' </summary>
     Public Function GetPdbNum(ByVal DataID As Integer, ByVal ArrIdx As Integer, ByRef Stt As Integer) As Single
@@ -490,7 +491,7 @@ Public Class PacFileObject
                 If DataA.Length - 1 >= ArrIdx Then
                     Stt = 0
                     Try
-                        RetVal = CSng(DataA(ArrIdx))
+                        RetVal = Single.Parse(DataA(ArrIdx), Globalization.CultureInfo.InvariantCulture)
                         ItemFound = True
                     Catch ex As Exception
                         RetVal = 0.0
@@ -526,8 +527,8 @@ Public Class PacFileObject
                     ReDim Preserve DataA(ArrIdx)
                 End While
                 Try
-                    ' Single.ToString follows the current culture's number format.
-                    DataA(ArrIdx) = Value.ToString
+                    ' Written with a decimal point whatever the culture, as the comma separates elements.
+                    DataA(ArrIdx) = Value.ToString(Globalization.CultureInfo.InvariantCulture)
                     DataI.IdData = Join(DataA, ",")
                     ItemFound = True
                 Catch ex As Exception

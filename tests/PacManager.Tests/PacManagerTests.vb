@@ -216,8 +216,15 @@ Public Class PacManagerTests
         Pick(Expand(Tree("tvPcConfig"), "Cfg1: PC cell"))
         CType(Selected, ControllerDef).ControllerName = "Renamed cell"
         Pac.GPLUpdateSelectedNode(True)
+        Dim controller As String = Path.Combine(PcDir, "Cfg1", "controller.pac")
+        ' A write that fails keeps the change to be saved again.
+        File.Delete(controller)
+        Directory.CreateDirectory(controller)
         ClickTool("FileSaveConfiguration")
-        Assert.Contains("""Network system name"" = ""Renamed cell""", File.ReadAllText(Path.Combine(PcDir, "Cfg1", "controller.pac")))
+        Assert.Contains(Answers.Seen, Function(m) m.StartsWith("File Error"))
+        Directory.Delete(controller)
+        ClickTool("FileSaveConfiguration")
+        Assert.Contains("""Network system name"" = ""Renamed cell""", File.ReadAllText(controller))
     End Sub
 
     <Fact>
@@ -228,6 +235,23 @@ Public Class PacManagerTests
         Pac.GPLUpdateSelectedNode(True)
         ClickTool("FileSaveConfiguration")
         Assert.Contains("""Robot name"" = ""Picker""", File.ReadAllText(Path.Combine(Disk, "flash", "config", "robot01.pac")))
+    End Sub
+
+    <Fact>
+    Public Sub SavingAMotorKeepsFractionsWhereTheDecimalSeparatorIsAComma()
+        Dim robot As String = Path.Combine(PcDir, "Cfg1", "robot01.pac")
+        File.WriteAllText(robot, File.ReadAllText(robot).Replace("""Commutation method"" = 0, 0,", """Commutation method"" = 0, 1.5,"))
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Activate()
+            Pick(Expand(Tree("tvPcConfig"), "Cfg1: PC cell", "Robot1: Arm").Nodes(1))
+            Pac.GPLUpdateSelectedNode(True)
+            ClickTool("FileSaveConfiguration")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Contains("""Commutation method"" = 0,1.5, 0, 0, 0", File.ReadAllText(robot))
     End Sub
 
     <Fact>
