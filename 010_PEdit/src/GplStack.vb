@@ -43,29 +43,33 @@ Public Class GplStack
 		If isUpdating Then Return
 		isUpdating = True
 		lvStack.BeginUpdate()
-		lvStack.Items.Clear()
-		If Not ThreadName Is Nothing AndAlso ThreadName.Length <> 0 Then
-			Dim Stack As New Communications.StackObj
-			Dim f As Integer
-			Stack = GPL.StackShow(ThreadName, -1)
-			' A negative status or no frames leaves the list empty. The other arrays are read at
-			' index f, so they must be at least as long as objFrameNumber.
-			If Stack.objStatusCode >= 0 AndAlso Not Stack.objFrameNumber Is Nothing Then
-				For f = 0 To Stack.objFrameNumber.Length - 1
-					Dim li As New ListViewItem
-					li.Text = CStr(Stack.objFrameNumber(f))
-					lvStack.Items.Add(li)
-					li.SubItems.Add(Stack.objProjectName(f))
-					li.SubItems.Add(Stack.objProcessName(f))
-					li.SubItems.Add(CStr(Stack.objProcessLine(f)))
-					li.SubItems.Add(Stack.objFileName(f))
-					li.SubItems.Add(CStr(Stack.objFileLine(f)))
-					li.SubItems.Add(CStr(Stack.objFrameSize(f)))
-				Next
+		' A failed request still ends the update, so the next refresh is not skipped.
+		Try
+			lvStack.Items.Clear()
+			If Not ThreadName Is Nothing AndAlso ThreadName.Length <> 0 Then
+				Dim Stack As New Communications.StackObj
+				Dim f As Integer
+				Stack = GPL.StackShow(ThreadName, -1)
+				' A negative status or no frames leaves the list empty. The other arrays are read at
+				' index f, so they must be at least as long as objFrameNumber.
+				If Stack.objStatusCode >= 0 AndAlso Not Stack.objFrameNumber Is Nothing Then
+					For f = 0 To Stack.objFrameNumber.Length - 1
+						Dim li As New ListViewItem
+						li.Text = CStr(Stack.objFrameNumber(f))
+						lvStack.Items.Add(li)
+						li.SubItems.Add(Stack.objProjectName(f))
+						li.SubItems.Add(Stack.objProcessName(f))
+						li.SubItems.Add(CStr(Stack.objProcessLine(f)))
+						li.SubItems.Add(Stack.objFileName(f))
+						li.SubItems.Add(CStr(Stack.objFileLine(f)))
+						li.SubItems.Add(CStr(Stack.objFrameSize(f)))
+					Next
+				End If
 			End If
-		End If
-		lvStack.EndUpdate()
-		isUpdating = False
+		Finally
+			lvStack.EndUpdate()
+			isUpdating = False
+		End Try
 	End Sub
 
 

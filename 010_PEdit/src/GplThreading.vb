@@ -51,40 +51,42 @@ Public Class GplThreading
         isUpdating = True
 
         lvThreads.BeginUpdate()
+        ' A failed request still ends the update, so the next update is not skipped.
+        Try
+            Dim lvItem As ListViewItem
+            Dim tss As New TcpGplEdit.Communications.ThreadStatusObj
 
-        Dim lvItem As ListViewItem
-        Dim tss As New TcpGplEdit.Communications.ThreadStatusObj
+            tss = GPL.ThreadShow(ThreadName)
 
-        tss = GPL.ThreadShow(ThreadName)
+            ' A negative status code leaves the list unchanged.
+            If (tss.objStatusCode >= 0) Then
+                Dim blnFound As Boolean = False
+                For Each lvItem In lvThreads.Items
+                    ' The match ignores case and only the first matching row is replaced. The new row
+                    ' takes the name as the controller spells it.
+                    If (lvItem.Text.ToLower = ThreadName.ToLower) Then
+                        blnFound = True
+                        lvItem.Remove()
+                        Exit For
+                    End If
+                Next
 
-        ' A negative status code leaves the list unchanged.
-        If (tss.objStatusCode >= 0) Then
-            Dim blnFound As Boolean = False
-            For Each lvItem In lvThreads.Items
-                ' The match ignores case and only the first matching row is replaced. The new row
-                ' takes the name as the controller spells it.
-                If (lvItem.Text.ToLower = ThreadName.ToLower) Then
-                    blnFound = True
-                    lvItem.Remove()
-                    Exit For
-                End If
-            Next
-
-            ' Unlike refreshThreads, this row gets no state colour.
-            lvItem = New ListViewItem
-            lvItem.Text = tss.objThreadName
-            lvThreads.Items.Add(lvItem)
-            lvItem.SubItems.Add(tss.objThreadState.ToString)
-            lvItem.SubItems.Add(tss.objThreadStatus & ", " & tss.objThreadStatusString)
-            lvItem.SubItems.Add(tss.objProjectName)
-            lvItem.SubItems.Add(tss.objFileName)
-            lvItem.SubItems.Add(tss.objLineNumber)
-            lvItem.Selected = blnFound
-            lvThreads.Sort()
-        End If
-
-        lvThreads.EndUpdate()
-        isUpdating = False
+                ' Unlike refreshThreads, this row gets no state colour.
+                lvItem = New ListViewItem
+                lvItem.Text = tss.objThreadName
+                lvThreads.Items.Add(lvItem)
+                lvItem.SubItems.Add(tss.objThreadState.ToString)
+                lvItem.SubItems.Add(tss.objThreadStatus & ", " & tss.objThreadStatusString)
+                lvItem.SubItems.Add(tss.objProjectName)
+                lvItem.SubItems.Add(tss.objFileName)
+                lvItem.SubItems.Add(tss.objLineNumber)
+                lvItem.Selected = blnFound
+                lvThreads.Sort()
+            End If
+        Finally
+            lvThreads.EndUpdate()
+            isUpdating = False
+        End Try
     End Sub
 
     Public Sub GPLThreadRemoved()

@@ -225,6 +225,49 @@ Public Class ToolWindowTests
                   End Sub, "Twrecord")
     End Sub
 
+    ' A reply that cannot be read (no closing DATA tag) fails the stack and thread panels' request; their next refresh
+    ' still asks the controller, here a listener of the test's own (on an address of its own) answering each request in
+    ' turn, to which the running editor's client connects.
+    <Fact>
+    Public Sub StackAndThreadsPanelsRefreshAgainAfterAFailedRequest()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.2"), 0)
+        listener.Start()
+        Dim replies As New Queue(Of String)({"<DATA>x", "<DATA>0, P, Main, 2, Main.gpl, 3, 16</DATA>", "<DATA></DATA>", "<DATA>x",
+                                             "<DATA>T1, Paused, 0, ""ok"", P, Main, 2, Main.gpl, 3</DATA>"})
+        Dim server As New Threading.Thread(Sub()
+                                               Using c As Net.Sockets.TcpClient = listener.AcceptTcpClient(), r As New StreamReader(c.GetStream()), w As New StreamWriter(c.GetStream()) With {.AutoFlush = True}
+                                                   Dim line As String = r.ReadLine()
+                                                   Do Until line Is Nothing OrElse replies.Count = 0
+                                                       If line <> "" Then w.WriteLine(replies.Dequeue() & vbCrLf & "<STATUS>0,""ok""</STATUS>")
+                                                       If replies.Count > 0 Then line = r.ReadLine()
+                                                   Loop
+                                               End Using
+                                           End Sub) With {.IsBackground = True}
+        server.Start()
+        StoreTrialStart(Now.AddDays(-2))
+        Try
+            StartupTests.RunMain(DialogResult.No, Sub(frm, answers)
+                                                      GPLCOMM.Connect("127.0.0.2", CStr(CType(listener.LocalEndpoint, Net.IPEndPoint).Port))
+                                                      Try
+                                                          Dim stack As New GplStack
+                                                          stack.GPLActivate(GPLCOMM, "", True)
+                                                          Assert.ThrowsAny(Of Exception)(Sub() stack.GPLUpdateStack("T1"))
+                                                          stack.GPLUpdateStack("T1")
+                                                          Assert.Equal({"0", "P", "Main", "2", "Main.gpl", "3", "16"}, Cells(stack.lvStack.Items(0)))
+                                                          Dim threads As New GplThreading
+                                                          threads.GPLActivate(GPLCOMM, True)
+                                                          Assert.ThrowsAny(Of Exception)(Sub() threads.GPLUpdateThread("T1"))
+                                                          threads.GPLUpdateThread("T1")
+                                                          Assert.Equal({"T1", "Paused", "0, ok"}, Cells(threads.lvThreads.Items(0)).Take(3))
+                                                      Finally
+                                                          GPLCOMM.DisConnect()
+                                                      End Try
+                                                  End Sub)
+        Finally
+            listener.Stop()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WebPagesOpenDocumentsSentToTheControllersPages()
         Connected(Sub(frm, answers)
