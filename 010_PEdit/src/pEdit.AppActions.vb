@@ -536,10 +536,11 @@ Partial Public Class pEdit
     End Sub
 
     ''' <summary>
-    ''' The parameter only decides whether active tool windows are enabled or disabled at the end.
+    ''' The flag passed in becomes False when connecting fails and True again when the user cancels
+    ''' the disconnect; it decides whether active tool windows are enabled or disabled at the end.
     ''' Connecting shows a status dialog. Disconnecting first closes controller-resident editors.
     ''' </summary>
-    Private Sub InitConnections(ByVal IsConnected As Boolean)
+    Private Sub InitConnections(ByRef IsConnected As Boolean)
         Dim Results As Boolean
         Dim f As dlgStatus = New dlgStatus
 
@@ -592,6 +593,7 @@ Partial Public Class pEdit
                     GPLFTP.QuitImmediately()
                 Else
                     MessageBox.Show("Disconnect Cancelled.", "Operation Cancelled", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    IsConnected = True
                     GoTo UpdateControls
                 End If
             Catch

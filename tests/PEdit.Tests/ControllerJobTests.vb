@@ -187,7 +187,11 @@ Public Class ControllerJobTests
                       Editor(frm).Document.Text = "' first" & vbCrLf & Program
                       ProjectMenu(frm, "tvMemory", "Cjsave2/Main.gpl", "E&dit")
                       Editor(frm).Document.Text = "' second" & vbCrLf & Program
+                      ' Cancelled at the question whether to save, the disconnect leaves the editor connected.
+                      answers.Answer = DialogResult.Cancel
+                      frm.fileDisconnectMenuItem.PerformClick()
                       answers.Answer = DialogResult.Yes
+                      Assert.Contains("Connected: 10417", frm.Text)
                       frm.fileDisconnectMenuItem.PerformClick()
                       Assert.DoesNotContain("Connected", frm.Text)
                       Assert.StartsWith("' first", File.ReadAllText(Path.Combine(Disk, "GPL/Cjsave/Main.gpl")))
@@ -208,7 +212,7 @@ Public Class ControllerJobTests
                                                                                                   Press(f, If(shown = 1, "btnConnect", "btnCancel"))
                                                                                               End Sub
                                                                                  frm.fileConnectMenuItem.PerformClick()
-                                                                                 Assert.DoesNotContain("Connected", frm.Text)
+                                                                                 Assert.Contains("* Offline *", frm.Text)
                                                                              End Sub)
         DropPreferences()
         Assert.Contains(answers.Seen, Function(s) s.StartsWith("Connection Error: "))
