@@ -701,10 +701,11 @@ Partial Public Class pEdit
                 Select Case FileType.ToLower
                     Case Is = "gpo"
 
-                        ' The text before the first dot of FileName picks the object editor view,
-                        ' and a prefix that matches no case leaves MotionType at its default
-                        ' value.
+                        ' The text before the first dot of FileName, or its first two parts after
+                        ' the GPL namespace, picks the object editor view, and a prefix that
+                        ' matches no case leaves MotionType at its default value.
                         Dim part2() As String = FileName.Split(".")
+                        If part2.Length > 1 AndAlso part2(0).ToLower = "gpl" Then part2(0) &= "." & part2(1)
                         Select Case part2(0).ToLower
                             Case "gpl.location", "location"
                                 MotionType = GplMotionObjectEdit.ObjectType.MotionLocationRoot
